@@ -1,0 +1,112 @@
+Option Strict Off
+Option Explicit On
+Module basSetXML20840_2
+	
+	'---------------------------------------------------------------------------------
+	' 機能      : 資格障害発生届（様式第２１－７号の４の２） XMLデータ作成関数
+	'
+	' 返り値    : 0   - 正常終了
+	'           : 0外 - 異常終了
+	'
+	' 機能説明  : XMLデータ作成処理を行う
+	'---------------------------------------------------------------------------------
+
+    Private Const FileID As String = "495000020840030653"
+
+    ''' <summary>
+    ''' Builds this form's file for one set from its template. Returns 0 only after the save and the
+    ''' move both succeed; every other exit returns -1.
+    ''' </summary>
+    Function SetXML20840_2(ByRef strFileLineData As basIkkatuRun.T_FileData, ByVal intSinSetNum As Short, ByRef strSinseiUnit As basIkkatuRun.ikkatuFileSetUnit) As Short
+
+        Dim objDom As MSXML2.DOMDocument60
+
+        Dim objParent As MSXML2.IXMLDOMNode
+
+        Dim rtn As Short
+        Dim OtherErrFlag As Short
+        Dim strTmpXMLFileName As String
+
+        Dim strCopyBeforeFileName As String
+
+        Dim strFileName As String
+        Dim strCodeP As String
+
+        Dim intCnt_i As Short
+
+        objDom = New MSXML2.DOMDocument60Class
+        objParent = Nothing
+        ' Preset to -1 so that every early exit reports failure. Only the last step sets 0.
+        SetXML20840_2 = -1
+        OtherErrFlag = 0
+
+        strCopyBeforeFileName = My.Application.Info.DirectoryPath & "\XML\495000020840030653.xml"
+        ' The working copy always has the same fixed name, so calls must run one at a time.
+        FileCopy(strCopyBeforeFileName, My.Application.Info.DirectoryPath & "\XML\495000020840030653_01.xml")
+
+        strTmpXMLFileName = My.Application.Info.DirectoryPath & "\XML\495000020840030653_01.xml"
+        rtn = XMLLoad(strTmpXMLFileName, "DataRoot", objDom, objParent)
+
+        If rtn <> 0 Then
+            ErrLogMake(-42, intSinseiNum, "")
+            Exit Function
+        End If
+
+        strCodeP = "A-250046-004_1/"
+
+        For intCnt_i = 0 To 11
+        Next intCnt_i
+
+
+        strCodeP = "A-250046-004_2/"
+
+        For intCnt_i = 0 To 11
+        Next intCnt_i
+
+
+        If OtherErrFlag <> 0 Then
+            ErrLogMake(-40, intSinseiNum, "")
+            objParent = Nothing
+            objDom = Nothing
+
+            Exit Function
+        End If
+
+        'XMLファイルのセーブ
+        rtn = XMLSave(strTmpXMLFileName, objDom)
+
+        If rtn <> 0 Then
+            ErrLogMake(-46, intSinseiNum, "")
+            objParent = Nothing
+            objDom = Nothing
+
+            Exit Function
+        End If
+
+        ' The name is taken before the move, which needs it. The set number is passed one-based,
+        ' so intSinSetNum 0 goes to set folder 1.
+        strFileName = GetFileName(strTmpXMLFileName)
+
+        'セット別対象フォルダに移動
+        rtn = AppointSetFolder(strTmpXMLFileName, intSinSetNum + 1, strFileName)
+
+        If rtn <> 0 Then
+            ErrLogMake(-41, intSinseiNum, "")
+            objParent = Nothing
+            objDom = Nothing
+
+            Exit Function
+        End If
+
+        ' This form's file is stored in the set unit's first temp-file slot, not as its main form
+        ' file name.
+        strSinseiUnit.strTempFileName(0) = strFileName
+
+        GSLogOut(CStr(intSinSetNum + 1) & " セット目 申請書ファイル作成 完了!")
+
+        objParent = Nothing
+        objDom = Nothing
+        SetXML20840_2 = 0
+
+    End Function
+End Module

@@ -1,0 +1,80 @@
+Imports System.Xml
+Imports RalnoZo.XmlInterface
+Imports RalnoZo
+
+''' <summary>
+''' Fetches the application list for one submission number with a GET to
+''' 1/access/apply/{SendNumber}. The number is appended without encoding.
+''' </summary>
+Public Class HttpApplylist
+    Inherits HttpBase
+
+    '**********************************************************************
+    '*　機能　：　申請一覧情報取得
+    '*　関数名　：　HttpGet（AccessKey As String, SendNumber As String, ByRef recvResult As Result, ByRef recvApplData As ApplDataApplyList）
+    '*　戻り値　：　int型
+    '*　引数　：　(I-)AccessKey：アプリケーションキー
+    '*　（止お）　（I-)SendNumber：提出番号
+    '*　（止お）　　(O-)recvResult：結果情報
+    '*　（止お）　　(O-)recvApplData：申請情報
+    '*　備考　：　結果がOKの場合、受信したデータが recvResult および recvApplData に設定されます
+    '**********************************************************************
+    Public Function HttpGet(AccessKey As String, SendNumber As String, ByRef recvResult As Result, ByRef recvApplData As ApplDataApplyList) As Integer
+        Dim ret As Integer
+        Dim strRes As String = ""                                           '受信データ
+        Dim xmlR As New XmlApplylistR                                       '受信データ解析クラス
+        Dim xml As New XmlDocument()                                        '受信データ用XMLコントロール
+        Dim result As Integer                                               '処理結果
+
+        ' Return codes: 0 success, -10004 send failure, -1 receive failure after a good send, and
+        ' -2 any exception, including unparsable XML.
+        ret = -1
+
+        Try
+            ' SetHeader adds this field as the x-eGovAPI-AccessKey header, so it is set on each
+            ' call.
+            LoginAccessKey = AccessKey
+            url = EGOVAPI_URL & "1/access/apply/" & SendNumber
+            '電文送信
+            result = HttpSend()
+            If result <> 0 Then
+                ret = -10004              '通信エラー
+            End If
+            '電文受信
+            If result = 0 Then
+                result = HttpRecv(strRes)
+            End If
+
+            If result = 0 Then
+                '受信データをXML解析
+                xml.LoadXml(strRes)
+                xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
+                ' The outputs are filled only on this path.
+                ret = 0
+            End If
+
+        Catch ex As Exception
+            ret = -2
+        End Try
+
+        Return ret
+    End Function
+
+    '**********************************************************************
+    '*　関数名　：　SetHeader
+    '*　機能　：　Headerタグ設定
+    '*　引数　：　なし
+    '*　備考　：　ヘッダを追加する場合、オーバーライドしてください
+    '**********************************************************************
+    Protected Overrides Sub SetHeader()
+        ' 基底クラスのHTTPヘッダーの設定を呼び
+        ' WebRequestのHTTPヘッダーにContent-Type, Authorizationを設定
+        MyBase.SetHeader()
+
+        ' Access key付加
+        WebReq.Headers.Add("x-eGovAPI-AccessKey", LoginAccessKey)
+
+    End Sub
+
+
+End Class

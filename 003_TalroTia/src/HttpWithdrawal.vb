@@ -1,0 +1,90 @@
+Imports System.Xml
+Imports RalnoZo.XmlInterface
+Imports RalnoZo
+
+''' <summary>
+''' Withdraws an application with a POST to 1/access/withdrawal. XmlWithdrawalS and
+''' DataRootWithdrawal are also used by HttpAmendapply and HttpReamend, and XmlWithdrawalR and
+''' ApplDataWithdrawal also by HttpPartamend, so changing them affects those classes too.
+''' </summary>
+Public Class HttpWithdrawal
+    Inherits HttpBase
+
+    '**********************************************************************
+    '*　機能　：　申請取下
+    '*　関数名　：　HttpPost（AccessKey As String, sendPara As DataRootWithdrawal, recvResult As Result, recvApplData As ApplDataWithdrawal）
+    '*　戻り値　：　int型
+    '*　引数　：　(I-)AccessKey：アプリケーションキー
+    '*              sendPara：送信情報
+    '*　（止お）　　(O-)recvResult：結果情報
+    '*　（止お）　　(O-)recvApplData：申請情報（申請日時）
+    '*　備考　：　通常電文
+
+    '**********************************************************************
+    Public Function HttpPost(AccessKey As String, sendPara As DataRootWithdrawal, ByRef recvResult As Result, ByRef recvApplData As ApplDataWithdrawal) As Integer
+        Dim ret As Integer
+        Dim strRes As String = ""                                           '受信データ
+        Dim xmlR As New XmlWithdrawalR                                      '受信データ解析クラス
+        Dim xmlS As New XmlWithdrawalS                                      '送信データXML作成クラス
+        Dim xml As New XmlDocument()                                        '受信データ用XMLコントロール
+        Dim result As Integer                                               '処理結果
+        ' Return codes: 0 success, -10004 send failure, -1 receive failure after a good send, and
+        ' -2 any exception. -10001 is set when XmlCreate fails.
+        ret = -1
+
+        Try
+            ' SetHeader sends this field as the x-eGovAPI-AccessKey header.
+            LoginAccessKey = AccessKey
+            ' アクセスURL作成
+            url = EGOVAPI_URL & "1/access/withdrawal"
+            '電文送信
+            ' 送信情報をXMLに設定
+            result = xmlS.XmlCreate(sendPara)
+            If result <> 0 Then
+                ret = -10001
+            End If
+
+            'ＨＴＴＰ送信
+            result = HttpSend(xmlS.xDocument.OuterXml)
+            If result <> 0 Then
+                ret = -10004          '通信エラー
+            End If
+            '電文受信
+            If result = 0 Then
+                result = HttpRecv(strRes)
+            End If
+
+            If result = 0 Then
+                '受信データをXML解析
+                xml.LoadXml(strRes)
+                xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
+                ' The outputs are filled only on this path.
+                ret = 0
+            End If
+
+        Catch ex As Exception
+            ret = -2
+
+        End Try
+
+        Return ret
+    End Function
+
+    '**********************************************************************
+    '*　関数名　：　SetHeader
+    '*　機能　：　Headerタグ設定
+    '*　引数　：　なし
+    '*　戻り値  : なし
+    '*　備考　：　ヘッダを追加する場合、オーバーライドしてください
+    '**********************************************************************
+    Protected Overrides Sub SetHeader()
+        ' 基底クラスのHTTPヘッダーの設定を呼び
+        ' WebRequestのHTTPヘッダーにContent-Type, Authorizationを設定
+        MyBase.SetHeader()
+
+        ' Access key付加
+        WebReq.Headers.Add("x-eGovAPI-AccessKey", LoginAccessKey)
+
+    End Sub
+
+End Class
