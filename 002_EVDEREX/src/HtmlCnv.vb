@@ -111,9 +111,9 @@ Public Class HtmlCnv
             Next
         Catch ex As Exception
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(ihd)
+            If System.Runtime.InteropServices.Marshal.IsComObject(ihd) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ihd)
             ihd = Nothing
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(ieDoc)
+            If System.Runtime.InteropServices.Marshal.IsComObject(ieDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ieDoc)
             ieDoc = Nothing
         End Try
 

@@ -267,7 +267,7 @@ Public Class XmlLogOut
         ' ここはプロジェクト別に記述
         '***************
         Dim cnt As Integer = 0
-        For Each classinfo1 As XmlInterface.ApplyHistoryContents In OutObj.AmendDocItem
+        For Each classinfo1 As XmlInterface.AmendDocContents In OutObj.AmendDocItem
             ClassOutput(cnt + 1 & " : ", classinfo1)
             cnt += 1
         Next

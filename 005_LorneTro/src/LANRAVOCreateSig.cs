@@ -146,7 +146,9 @@ namespace LorneTro
                 for (int i = 0, loopTo = Fname3.Length - 1; i <= loopTo; i++)
                 {
 
-                    Reference remoteReference2 = new Reference();
+                    // Mono's SignedXml resolves no file URI, so the attachment is read here, a relative
+                    // name from the document's folder as .NET resolves it; the URI stays the name.
+                    Reference remoteReference2 = new Reference(File.OpenRead(new Uri(new Uri(xDocument.BaseURI), Fname3[i]).LocalPath));
                     remoteReference2.Uri = Fname3[i];
                     if (x509.SignatureAlgorithm.FriendlyName == "sha256RSA")
                     {
