@@ -98,10 +98,10 @@ Public Class HttpBase
     End Property
     Protected ReadOnly Property FileName As String
         Get
-            ' CodeBase is a URI, and GetDirectoryName turns it into "file:\C:\dir". The
-            ' Replace strips the scheme so the INI and log files sit beside the library under
-            ' its base name. For example, "C:\dir\Lib.dll" gives "C:\dir\Lib".
-            Return Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.CodeBase).Replace("file:\", "") + "\" + Path.GetFileNameWithoutExtension(System.Reflection.Assembly.GetExecutingAssembly.CodeBase)
+            ' CodeBase is a URI; its LocalPath is the library's own path, so the INI and log
+            ' files sit beside the library under its base name. For example, "C:\dir\Lib.dll"
+            ' gives "C:\dir\Lib".
+            Return Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.CodeBase).LocalPath) + "\" + Path.GetFileNameWithoutExtension(System.Reflection.Assembly.GetExecutingAssembly.CodeBase)
         End Get
     End Property
     Protected ReadOnly Property IniFileName As String
