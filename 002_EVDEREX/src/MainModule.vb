@@ -225,6 +225,7 @@ Module MainModule
     ''' リターンコードファイル初期化
     ''' </summary>
     Private Sub RtnLog()
+        System.IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath + "\" + ComCnst.OUT_BASE)
         System.IO.File.Delete(My.Application.Info.DirectoryPath + "\" + RTNLOG_FILENAME)
     End Sub
 
