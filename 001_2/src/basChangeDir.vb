@@ -9,9 +9,9 @@ Module basChangeDir
 	'       備考
 	'===========================================================================================
     Public Sub ChangeDir(ByVal strPath As String)
-        ' ChDir does not switch the current drive, so the drive from the path's first character is
-        ' set first.
-        ChDrive(Left(strPath, 1))
+        ' ChDir does not switch the current drive, so the drive of a path that names one ("C:...")
+        ' is set first.
+        If Mid(strPath, 2, 1) = ":" Then ChDrive(Left(strPath, 1))
         ChDir(strPath)
     End Sub
 End Module

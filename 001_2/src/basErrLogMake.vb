@@ -45,7 +45,7 @@ Module basErrLogMake
             lngRtn = Dir(wstrErrorCSV)
             If Len(lngRtn) Then
                 Kill(wstrErrorCSV)
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 Threading.Thread.Sleep(1)
             End If
         End If

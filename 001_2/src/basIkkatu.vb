@@ -8,6 +8,18 @@ Module basIkkatu
 
 	'定数
 	Public Const C_MsgBoxTitle As String = "一括申請"           '手順書Excel生成ＤＬＬのメッセージボックスタイトル名
+	Public Const RTN_OK As Short = 0                  '処理結果：正常
+	Public Const SUB_NORMAL As Short = 0              '処理結果：正常
+	Public Const cFRS_NORMAL As Short = 0             '処理結果：正常
+	Public Const ERR_SYORI_END As Short = -1          '処理結果：異常終了
+
+	'エラーコード（ErrLogMake のコード）
+	Public Enum IkkatuCode As Short
+		XMLInputError = -40         '申請書情報設定
+		FolderSettingError = -41    '申請書情報ファイル_フォルダ名指定後格納処理
+		XMLGetError = -42           '申請書情報ファイルの読み込み
+		XMLOutputError = -46        '申請書情報ファイルの保存
+	End Enum
 
 	'INIファイル関連
 

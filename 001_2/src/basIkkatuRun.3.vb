@@ -9,8 +9,6 @@ Partial Module basIkkatuRun
 
     ' 部分補正識別
 
-    Public Declare Function TempInfoSet Lib "TagAddsDLL.dll" (ByVal plngTempNum As Integer, ByVal pstrBookName As String, ByVal pstrTempFileName As String, ByVal pstrKoseiInfoFileName As String, ByVal pstrSetFileName As String) As Integer
-    Private Declare Function TagAdds Lib "TagAddsDLL.dll" (ByVal plngTempNum As Integer, ByVal pstrInFileName As String, ByVal pstrOutFileName As String, ByVal plngKouseiKey As Integer) As Integer
 
     '********************************************************************************
     '*  [ﾓｼﾞｭｰﾙ名]  basIkkatuRun

@@ -247,7 +247,7 @@ Partial Module basIkkatuRun
                     If intChrCount = UBound(vntSplitWkData) Then
                         ReDim Preserve vntSplitData(intColCount)
                         vntSplitData(intColCount) = "InputDataError!"
-                        Exit For
+                        Return vntSplitData
                     End If
                     strWkHead = strWkHead & "," & vntSplitWkData(intChrCount + 1)
                     intChrCount = intChrCount + 1

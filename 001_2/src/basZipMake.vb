@@ -30,13 +30,13 @@ Module basZipMake
     '選択ファイルから要求ファイルを作成する
     Private Declare Function flmake Lib "flmake.dll" () As Integer
     '元ファイルをワークファイルにコピーする
-    Private Declare Function crcuts Lib "flmake.dll" (ByRef pstrFileName As String, ByRef pstrWorkFileName As String) As Integer
+    Private Declare Function crcuts Lib "flmake.dll" (ByVal pstrFileName As String, ByVal pstrWorkFileName As String) As Integer
     '明細書用xmlファイルを作成する
     Private Declare Function diflmk Lib "diflmk.dll" () As Integer
     '証明書用xmlファイルを作成する
     Private Declare Function xmlmk Lib "xmlmk.dll" () As Integer
     '圧縮処理
-    Private Declare Function Zip32s Lib "zip32s.dll" (ByRef pstrFileName As String, ByRef pstrZipName As String) As Integer
+    Private Declare Function Zip32s Lib "zip32s.dll" (ByVal pstrFileName As String, ByVal pstrZipName As String) As Integer
 
     '初期処理
     Private Function MFlngInitialize() As Integer

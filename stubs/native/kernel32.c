@@ -9,6 +9,8 @@
 #include <string.h>
 #include <strings.h>
 
+#include "vbstr.h"
+
 /* ---- INI files: GetPrivateProfileStringA, GetPrivateProfileIntA ---- */
 
 /* Reads the whole file named by a Windows-style path into a NUL-terminated buffer, or NULL. */
@@ -147,6 +149,8 @@ int GetPrivateProfileStringA(const char *app, const char *key, const char *def, 
     }
     out[n] = '\0';
     free(text);
+    /* 一括申請処理2 passes a default naming a Japanese folder (see vbstr.h). */
+    vbstr_done(def);
     return n;
 }
 

@@ -1,0 +1,13 @@
+/*
+ * Stand-in for diflmk.dll (built to libdiflmk.so, which Mono loads for Lib "diflmk.dll"). diflmk(), in the
+ * current folder: from WKdata\ssig.xml and WKdata\Xlink.txt writes WKdata\dig.txt (the signed
+ * information holding the digests of the files Xlink.txt names) and WKdata\shou.txt (the
+ * certificate). 0 ok; 1 link file bad, 2 signature data cannot open, 3 signature data bad, 4 a file
+ * cannot be hashed. The work is done by DllWork.exe (stubs/DllWork/Diflmk.vb).
+ */
+#include "dllwork.h"
+
+int diflmk(void)
+{
+    return dllwork_run("diflmk", 0, NULL);
+}
