@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Makes a throw-away RSA certificate "/C=JP/O=Test/CN=<name>" and adds it, with its private key,
 # to Mono's CurrentUser "My" store, unless a certificate of that name is there already.
-# Under Mono its Subject reads "C=JP, O=Test, CN=<name>". Usage: make-test-cert.sh "<name>" [dir]
+# Under Mono its X509Certificate2.Subject reads "CN=<name>, O=Test, C=JP" (certmgr lists it reversed). Usage: make-test-cert.sh "<name>" [dir]
 # The PEM certificate and key stay in dir (default: a temporary folder) as <name>.crt/.key.
 set -eu
 name="$1"; dir="${2:-$(mktemp -d)}"

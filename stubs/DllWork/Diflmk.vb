@@ -1,9 +1,8 @@
-Imports System.Security.Cryptography
 Imports System.Security.Cryptography.Xml
 
 ' The work of diflmk.dll's diflmk and diflmk_s (stubs/native/diflmk.c, diflmk_s.c), both alike:
-' from the signature data Vc_sig.exe left in WKdata\ssig.xml, the signed information with the
-' digests of the files WKdata\Xlink.txt names (taken anew from the files) goes to WKdata\dig.txt in
+' from the signature data Vc_sig.exe left in WKdata\ssig.xml, the signed information (with the
+' digests of the 構成情報 and of the files WKdata\Xlink.txt names) goes to WKdata\dig.txt in
 ' canonical form, the one sinsei.exe signs and xmlmk puts in the signature, and the certificate
 ' (base64) to WKdata\shou.txt.
 Module Diflmk
@@ -11,7 +10,7 @@ Module Diflmk
     Const DsigNs As String = "http://www.w3.org/2000/09/xmldsig#"
 
     ' 0 ok; 1 link file bad, 2 signature data cannot be opened, 3 signature data bad, 4 a file
-    ' cannot be hashed.
+    ' named in the link file has no digest in it.
     Function Diflmk() As Integer
         Dim files() As String = LinkFiles()
         If files Is Nothing Then Return 1
@@ -29,22 +28,13 @@ Module Diflmk
         Dim cert As XmlNode = doc.SelectSingleNode("//ds:Signature/ds:KeyInfo/ds:X509Data/ds:X509Certificate", ns)
         If info Is Nothing OrElse cert Is Nothing Then Return 3
 
+        ' Every file Xlink.txt names must be signed: a Reference of that URI with its digest.
         For Each name As String In files
-            Dim ref As XmlElement = Nothing
+            Dim digest As XmlNode = Nothing
             For Each r As XmlElement In info.SelectNodes("ds:Reference", ns)
-                If r.GetAttribute("URI") = name Then ref = r
+                If r.GetAttribute("URI") = name Then digest = r.SelectSingleNode("ds:DigestValue", ns)
             Next
-            If ref Is Nothing Then Return 3
-            Dim method As XmlElement = CType(ref.SelectSingleNode("ds:DigestMethod", ns), XmlElement)
-            Dim value As XmlNode = ref.SelectSingleNode("ds:DigestValue", ns)
-            If method Is Nothing OrElse value Is Nothing Then Return 3
-            Dim hash As HashAlgorithm = HashOf(method.GetAttribute("Algorithm"))
-            If hash Is Nothing Then Return 3
-            Try
-                value.InnerText = Convert.ToBase64String(hash.ComputeHash(File.ReadAllBytes(LocalPath(name))))
-            Catch ex As Exception
-                Return 4
-            End Try
+            If digest Is Nothing OrElse digest.InnerText.Trim() = "" Then Return 4
         Next
 
         Dim one As New XmlDocument()
@@ -57,13 +47,6 @@ Module Diflmk
         End Using
         File.WriteAllText("WKdata/shou.txt", cert.InnerText.Trim(), Utf8)
         Return 0
-    End Function
-
-    ' The hash a digest or signature method URI names (SHA-1 or SHA-256); Nothing for others.
-    Function HashOf(ByVal uri As String) As HashAlgorithm
-        If uri.EndsWith("sha256") Then Return SHA256.Create()
-        If uri.EndsWith("sha1") Then Return SHA1.Create()
-        Return Nothing
     End Function
 
     ' The file names of WKdata\Xlink.txt (its lines from the third on: line 1 is the certificate's

@@ -61,7 +61,8 @@ Module Xmlmk
             Dim sig As XmlElement = CType(template.CloneNode(True), XmlElement)
             sig.SetAttribute("Id", If(count > 1, id & "_" & n, id))
             Dim oldInfo As XmlNode = sig.SelectSingleNode("ds:SignedInfo", ns)
-            Dim newInfo As XmlNode = form.ImportNode(info.DocumentElement, True)
+            Dim newInfo As XmlElement = CType(form.ImportNode(info.DocumentElement, True), XmlElement)
+            newInfo.RemoveAttribute("xmlns")
             If oldInfo Is Nothing Then sig.PrependChild(newInfo) Else sig.ReplaceChild(newInfo, oldInfo)
             sig.SelectSingleNode("ds:SignatureValue", ns).InnerText = value
             sig.SelectSingleNode("ds:KeyInfo/ds:X509Data/ds:X509Certificate", ns).InnerText = cert

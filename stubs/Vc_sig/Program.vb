@@ -8,6 +8,21 @@
 Module Program
 
     Function Main() As Integer
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf FromOwnFolder
+        Return Sign()
+    End Function
+
+    ' Shell starts this program by a path with "\" separators, which Mono does not take for the
+    ' folder to look for LorneTro.dll (and RalnoZo.dll) in: they are loaded from the program's own.
+    Private Function FromOwnFolder(ByVal sender As Object, ByVal e As ResolveEventArgs) As Reflection.Assembly
+        Dim own As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location.Replace("\"c, "/"c))
+        Dim f As String = Path.Combine(own, New Reflection.AssemblyName(e.Name).Name & ".dll")
+        If File.Exists(f) Then Return Reflection.Assembly.LoadFrom(f)
+        Return Nothing
+    End Function
+
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Function Sign() As Integer
         Dim dir As String = Directory.GetCurrentDirectory()
         Dim status As String = "ng" & vbCrLf
         Dim ret As Integer = -1
