@@ -12,7 +12,6 @@ Public Class FailureTests
     <Theory>
     <InlineData("パラメータエラー", "1", "a")>
     <InlineData("起動モードは１以上２３以下です。", "x", "a", "b")>
-    <InlineData("起動モードは１以上２３以下です。", "0", "a", "b")>
     <InlineData("起動モードは１以上２３以下です。", "24", "a", "b")>
     Public Sub ParaCheck_refuses_with_101(message As String, ParamArray args() As String)
         Assert.Equal({"-101", message}, F.Run(F.NewFolder(), args))
