@@ -22,10 +22,10 @@ Public Interface IXMLDOMNodeList
 End Interface
 
 ' One DOM node over its System.Xml node.
-Friend Class DOMNode
+Public Class DOMNode
     Implements IXMLDOMElement
 
-    Friend ReadOnly Node As XmlNode
+    Friend Node As XmlNode
 
     Friend Sub New(ByVal n As XmlNode)
         Node = n
@@ -37,7 +37,6 @@ Friend Class DOMNode
     End Function
 
     Friend Shared Function Unwrap(ByVal n As IXMLDOMNode) As XmlNode
-        If TypeOf n Is DOMDocument60 Then Return CType(n, DOMDocument60).Doc
         Return CType(n, DOMNode).Node
     End Function
 
@@ -91,10 +90,19 @@ Friend Class DOMNodeList
     End Property
 End Class
 
+' The document is a node too: its members act on the XmlDocument (a document's text is read-only).
 Public Class DOMDocument60
-    Implements IXMLDOMNode
+    Inherits DOMNode
 
-    Friend Doc As New XmlDocument()
+    Public Sub New()
+        MyBase.New(New XmlDocument())
+    End Sub
+
+    Friend ReadOnly Property Doc As XmlDocument
+        Get
+            Return CType(Node, XmlDocument)
+        End Get
+    End Property
 
     Public Property validateOnParse As Boolean = True
     Public Property async As Boolean = True
@@ -107,10 +115,10 @@ Public Class DOMDocument60
                 d.Load(s)
             End Using
         Catch ex As Exception
-            Doc = New XmlDocument()
+            Node = New XmlDocument()
             Return False
         End Try
-        Doc = d
+        Node = d
         Return True
     End Function
 
@@ -141,31 +149,6 @@ Public Class DOMDocument60
             w.Flush()
         End Using
     End Sub
-
-    Public Function selectNodes(ByVal queryString As String) As IXMLDOMNodeList Implements IXMLDOMNode.selectNodes
-        Return New DOMNodeList(Doc.SelectNodes(queryString))
-    End Function
-
-    Public Function selectSingleNode(ByVal queryString As String) As IXMLDOMNode Implements IXMLDOMNode.selectSingleNode
-        Return DOMNode.Wrap(Doc.SelectSingleNode(queryString))
-    End Function
-
-    Public Function removeChild(ByVal childNode As IXMLDOMNode) As IXMLDOMNode Implements IXMLDOMNode.removeChild
-        Return DOMNode.Wrap(Doc.RemoveChild(DOMNode.Unwrap(childNode)))
-    End Function
-
-    Public Function hasChildNodes() As Boolean Implements IXMLDOMNode.hasChildNodes
-        Return Doc.HasChildNodes
-    End Function
-
-    Public Property text() As String Implements IXMLDOMNode.text
-        Get
-            Return Doc.InnerText
-        End Get
-        Set(ByVal value As String)
-            Throw New InvalidOperationException("text of a document cannot be set")
-        End Set
-    End Property
 End Class
 
 Public Class DOMDocument60Class
