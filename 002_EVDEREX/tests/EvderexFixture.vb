@@ -94,7 +94,7 @@ Public Class EvderexFixture
         Using z As ZipArchive = ZipFile.Open(Path.Combine(dir, "eGovIn", "apply.zip"), ZipArchiveMode.Create)
             For i As Integer = 1 To 7
                 Using w As New StreamWriter(z.CreateEntry(i.ToString("0000") & If(i < 7, "/kousei.xml", "/form.xml")).Open())
-                    w.Write(If(i < 7, "<構成情報><管理情報><手続名称>テスト手続" & i & "</手続名称><申請者氏名>申請 太郎</申請者氏名></管理情報></構成情報>", "<様式/>"))
+                    w.Write(If(i < 7, "<構成情報><管理情報><手続名称>テスト手続" & i & "</手続名称><申請者連絡先情報><申請者情報><氏名>申請 太郎</氏名></申請者情報></申請者連絡先情報></管理情報></構成情報>", "<様式/>"))
                 End Using
             Next
         End Using

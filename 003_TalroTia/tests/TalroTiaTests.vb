@@ -114,7 +114,7 @@ Public Class TalroTiaTests
     End Function
 
     Private Shared ReadOnly Kousei As String = "<?xml version=""1.0"" encoding=""utf-8""?><DataRoot><構成情報><管理情報><手続名称>テスト手続</手続名称>" &
-        "<申請者連絡先情報><申請者情報><申請者氏名>申請 太郎</申請者氏名></申請者情報></申請者連絡先情報></管理情報></構成情報></DataRoot>"
+        "<申請者連絡先情報><申請者情報><氏名>申請 太郎</氏名></申請者情報></申請者連絡先情報></管理情報></構成情報></DataRoot>"
 
     ''' <summary>Registers and logs in userID with certificate A, and applies one case folder.</summary>
     Private Shared Function NewApplication(userID As String, ByRef key As String) As String

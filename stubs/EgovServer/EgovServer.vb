@@ -18,8 +18,9 @@
 '   x-eGovAPI-AccessKey handed out by 2 (20: the AccessKey form field), and sees only its user's sends
 '   and applications: an unknown send number, arrive ID or notice is refused.
 ' - 3: the upload is a ZIP. It is kept under a new send number, and each top-level folder in it (a case
-'   folder) becomes one application with a new arrive ID, its procedure and applicant names read from the
-'   folder's management file (the XML holding 構成情報/管理情報). A folder without one is an error of the
+'   folder) becomes one application with a new arrive ID, its procedure name and its applicant's names
+'   (申請者連絡先情報/申請者情報: 氏名, 法人団体名, 部門名) read from the folder's management file (the XML
+'   holding 構成情報/管理情報). A folder without one is an error of the
 '   send: an Error item, and ErrorCount and ErrorFile (base64 of an HTML error report) in 4 and 5.
 ' - 7 withdraws (取下げ済), 9 re-submits (a new application under NewArriveID; the old one 再提出済),
 '   10 and 11 answer the open amend request (審査中). Each needs a ZIP upload and adds a history row (6).
@@ -290,7 +291,8 @@ Module Program
                 If kanri Is Nothing Then
                     s.Errors.Add({f.Key, "構成管理情報ファイル（構成情報/管理情報）がありません"})
                 Else
-                    s.Apps.Add(NewApp(user, f.Key, Item(kanri, "手続名称"), Item(kanri, "申請者氏名"), Item(kanri, "申請者法人団体名"), Item(kanri, "申請者部門名")))
+                    Dim applicant As XmlNode = If(kanri.SelectSingleNode("申請者連絡先情報/申請者情報"), New XmlDocument)
+                    s.Apps.Add(NewApp(user, f.Key, Item(kanri, "手続名称"), Item(applicant, "氏名"), Item(applicant, "法人団体名"), Item(applicant, "部門名")))
                 End If
             Next
         End Using
@@ -301,7 +303,8 @@ Module Program
     End Function
 
     Function ManagementInfo(entries As List(Of ZipArchiveEntry)) As XmlElement
-        For Each e As ZipArchiveEntry In entries
+        ' kousei.xml first: the separate layout's structure files hold a 構成情報/管理情報 too.
+        For Each e As ZipArchiveEntry In entries.OrderBy(Function(x) x.Name <> "kousei.xml")
             If Not e.Name.EndsWith(".xml", StringComparison.OrdinalIgnoreCase) Then Continue For
             Try
                 Dim x As New XmlDocument
