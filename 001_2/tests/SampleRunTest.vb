@@ -8,25 +8,31 @@ Imports System.Xml
 ' Runs the sample (001_2/sample: three cases, two of the single-signature layout, one of the
 ' separate layout with an attachment) through the program from its start, as the README starts it,
 ' and reads the ZIP: one folder per case with its forms, attachments and signed structure files.
+' Then the same cases as amendments (data/amendments.dat).
 Public Class SampleRunTest
 
     Private Const Dsig As String = "http://www.w3.org/2000/09/xmldsig#"
 
-    <Fact>
-    Public Sub TheSampleBecomesTheBatchZipWithSignedStructureFiles()
+    ' A run folder holding the sample (its data file and attachments), the certificate it names made.
+    Private Shared Function SampleRun() As ProgramRun
         Dim dir As String = Path.GetDirectoryName(GetType(basXMLAccess).Assembly.Location)
         While Not Directory.Exists(Path.Combine(dir, "001_2", "sample"))
             dir = Path.GetDirectoryName(dir)
         End While
         Process.Start("bash", """" & Path.Combine(dir, "tests", "make-test-cert.sh") & """ ""Ikkatsu Sample""").WaitForExit()
         Dim sample As String = Path.Combine(dir, "001_2", "sample")
+        Dim r As New ProgramRun()
+        For Each f As String In Directory.GetFiles(sample, "*", SearchOption.AllDirectories)
+            Dim target As String = Path.Combine(r.Dir, f.Substring(sample.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            File.Copy(f, target)
+        Next
+        Return r
+    End Function
 
-        Using r As New ProgramRun()
-            For Each f As String In Directory.GetFiles(sample, "*", SearchOption.AllDirectories)
-                Dim target As String = Path.Combine(r.Dir, f.Substring(sample.Length + 1))
-                Directory.CreateDirectory(Path.GetDirectoryName(target))
-                File.Copy(f, target)
-            Next
+    <Fact>
+    Public Sub TheSampleBecomesTheBatchZipWithSignedStructureFiles()
+        Using r As ProgramRun = SampleRun()
 
             Assert.Equal(0, r.Run())
             Assert.Equal({"0,全申請書のZIPファイルを作成しました。,申請書 3 件作成"}, r.ErrorLines())
@@ -51,6 +57,32 @@ Public Class SampleRunTest
                 Next
                 For Each n As String In signed
                     AssertSigned(zip, n)
+                Next
+            End Using
+        End Using
+    End Sub
+
+    ' Line A field 74 (申請種別) 部分補正 of the separate layout and 補正 of the single layout, where the
+    ' program adds no attachment tags with TagAdds, and 部分補正２ (written as 部分補正): each case is
+    ' zipped with its attachment, which its kousei.xml names beside its 申請種別 and 初回受付番号 (field 73).
+    <Fact>
+    Public Sub AmendmentsAreZippedWithTheirAttachments()
+        Using r As ProgramRun = SampleRun()
+            File.Copy(Path.Combine(Path.GetDirectoryName(GetType(SampleRunTest).Assembly.Location), "..", "..", "data", "amendments.dat"),
+                      Path.Combine(r.Dir, "ikkatsubase2.dat"), True)
+
+            Assert.Equal(0, r.Run())
+            Assert.Equal({"0,全申請書のZIPファイルを作成しました。,申請書 3 件作成"}, r.ErrorLines())
+
+            Using zip As ZipArchive = ZipFile.OpenRead(Path.Combine(r.Dir, "ikkatsu2.zip"))
+                For Each c As String() In {New String() {"4950000020415000(1)", "部分補正", "000000000000000011", "santei.csv"},
+                                           New String() {"4950000005898000(2)", "補正", "000000000000000012", "setsumei.txt"},
+                                           New String() {"4950000020415000(3)", "部分補正", "000000000000000013", "santei.csv"}}
+                    Dim kousei As String = Read(zip, c(0) & "/kousei.xml")
+                    Assert.Contains("<申請種別>" & c(1) & "</申請種別>", kousei)
+                    Assert.Contains("<初回受付番号>" & c(2) & "</初回受付番号>", kousei)
+                    Assert.Contains("<添付書類ファイル名称>" & c(3) & "</添付書類ファイル名称>", kousei)
+                    Assert.NotNull(zip.GetEntry(c(0) & "/" & c(3)))
                 Next
             End Using
         End Using

@@ -9,6 +9,7 @@ Module TagAddsDLL
     ' One tag: an empty 添付書類属性情報. The last one closes on the line of </構成情報>.
     Const Tag As String = "<添付書類属性情報><添付書類名称></添付書類名称><添付書類ファイル名称></添付書類ファイル名称>" &
                           vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & "</添付書類属性情報>"
+    Const TagPattern As String = "<添付書類属性情報>(.*?)(\s*)</添付書類属性情報>"
 
     ' TagAdds(count, in, out, key): in with count tags added at the end of its 構成情報, written to
     ' out. key 1 (single-signature layout) keeps the file's empty 申請書属性情報, which the program
@@ -33,7 +34,7 @@ Module TagAddsDLL
             text = text.Insert(closing + "</構成情報>".Length, vbCrLf & "<その他><納付関連情報><納付方法></納付方法><振込者氏名カナ></振込者氏名カナ></納付関連情報></その他>")
         End If
         If count > 0 Then
-            text = text.Insert(closing, String.Join(vbCrLf, Enumerable.Repeat(Tag, count)))
+            text = WithTags(text, closing, count)
         End If
         Try
             File.WriteAllText(LocalPath(outFile), text, Utf8)
@@ -43,6 +44,11 @@ Module TagAddsDLL
         Return 0
     End Function
 
+    ' text with count empty tags put before its </構成情報> at closing.
+    Private Function WithTags(ByVal text As String, ByVal closing As Integer, ByVal count As Integer) As String
+        Return text.Insert(closing, String.Join(vbCrLf, Enumerable.Repeat(Tag, count)))
+    End Function
+
     ' An empty element, written <name></name> or <name/>, and the blanks after it.
     Private Function Empty(ByVal name As String) As String
         Return "(<" & name & ">\s*</" & name & ">|<" & name & "\s*/>)\s*"
@@ -50,8 +56,11 @@ Module TagAddsDLL
 
     ' TempInfoSet(n, bookName, fileName, koseiName, setFile): fills tag n of setFile (counted from 1)
     ' with the document's name and file name. An even n names a document and its structure file:
-    ' tag n - 1 gets fileName, tag n koseiName (left empty when koseiName is). 0 ok; 1 setFile
-    ' cannot be read, 2 no such tag, 3 setFile cannot be written.
+    ' tag n - 1 gets fileName, tag n koseiName (left empty when koseiName is). A file with fewer tags
+    ' (an amendment, 申請種別 補正 or 部分補正, to which the program adds none with TagAdds) first gets
+    ' the empty tags it lacks, up to n, at the end of its 構成情報 as TagAdds puts them. 0 ok;
+    ' 1 setFile cannot be read, 2 no such tag (n < 1, or no 構成情報 to add it to), 3 setFile cannot
+    ' be written.
     Function TempInfoSet(ByVal n As Integer, ByVal bookName As String, ByVal fileName As String, ByVal koseiName As String, ByVal setFile As String) As Integer
         Dim text As String
         Try
@@ -59,7 +68,6 @@ Module TagAddsDLL
         Catch ex As Exception
             Return 1
         End Try
-        Dim tags As MatchCollection = Regex.Matches(text, "<添付書類属性情報>(.*?)(\s*)</添付書類属性情報>", RegexOptions.Singleline)
         Dim fill As New SortedDictionary(Of Integer, String)
         If n Mod 2 = 1 Then
             fill(n) = fileName
@@ -67,6 +75,9 @@ Module TagAddsDLL
             fill(n - 1) = fileName
             If koseiName <> "" Then fill(n) = koseiName
         End If
+        Dim lacking As Integer = fill.Keys.Max() - Regex.Matches(text, TagPattern, RegexOptions.Singleline).Count
+        If lacking > 0 AndAlso text.Contains("</構成情報>") Then text = WithTags(text, text.LastIndexOf("</構成情報>"), lacking)
+        Dim tags As MatchCollection = Regex.Matches(text, TagPattern, RegexOptions.Singleline)
         For Each t As Integer In fill.Keys.Reverse()
             If t < 1 OrElse t > tags.Count Then Return 2
             Dim g As Group = tags(t - 1).Groups(1)
