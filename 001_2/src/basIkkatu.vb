@@ -279,6 +279,7 @@ GFlngCreateFolder_Err:
 		Do
 			fileNumber = FreeFile()
 
+			Err.Clear()
 			FileOpen(fileNumber, pstrFaileName, OpenMode.Input)
 
 			'使用中エラー（75）でなければ抜ける
