@@ -571,8 +571,8 @@ Partial Module basIkkatuRun
             End If
 
             ' Names in this list go to ZipMakeSingle and the ElseIf list goes to ZipMake; the
-            ' first matching branch wins. A name in neither list builds no ZIP. FlngRtn then still
-            ' holds the previous result, and that value decides the success branch below.
+            ' first matching branch wins. A name in neither list builds no ZIP. FlngRtn is then
+            ' set nonzero, so the case is counted as failed below.
             If ikkatuFileSet.strSinseiFileName(WkFileNo - 1) = "495000005895005592_01.xml" _
             Or ikkatuFileSet.strSinseiFileName(WkFileNo - 1) = "495000020520030077_01.xml" _
             Or ikkatuFileSet.strSinseiFileName(WkFileNo - 1) = "495000005896005593_01.xml" _
@@ -754,6 +754,8 @@ Partial Module basIkkatuRun
 
                 FlngRtn = ZipMake(strBSName, ikkatuFileSet)
 
+            Else
+                FlngRtn = -1
             End If
 
             ' intMakeZipCot starts at WkZipCo and drops by one for each failed case. The final log
@@ -796,11 +798,9 @@ Partial Module basIkkatuRun
 
         For WkFileNo = 1 To WkZipCo
 
-            ' The folder name is field 1 of the case's first line plus the 1-based case number,
-            ' e.g. appdir\<field 1>(3). AddCo is rebuilt here from zero with its own skip rules.
-            ' It has to land on the same first lines the build loop used, or a different folder
-            ' name is produced.
-            ikkatuFileNameSet = My.Application.Info.DirectoryPath & "\" & strFileData(WkFileNo * 2 - 1 + AddCo).strFileCellData(1) & "(" & CStr(WkFileNo) & ")"
+            ' The folder name is field 1 of the case's first line, as the build loop recorded it in
+            ' strProceId, plus the 1-based case number, e.g. appdir\<field 1>(3).
+            ikkatuFileNameSet = My.Application.Info.DirectoryPath & "\" & ikkatuFileSet.strProceId(WkFileNo - 1) & "(" & CStr(WkFileNo) & ")"
 
             ' The lookahead is not run on the last case, since no later case needs the offset.
             If WkFileNo <> WkZipCo Then
