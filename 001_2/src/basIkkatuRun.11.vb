@@ -312,9 +312,8 @@ Partial Module basIkkatuRun
         AryAns2(81) = "59"
         AryAns2(82) = "5a"
 
-        ' A LineNum of 0 or one past the end of the table throws inside the Try. The empty Catch
-        ' then ends the sub before the save, so the file keeps its old ID and the caller is not
-        ' told.
+        ' A LineNum of 0 or one past the end of the table throws inside the Try. The Catch
+        ' then passes the exception on to the caller before the save, so the file keeps its old ID.
         Try
             AnsNum = basXMLAccess.XMLLoad(ShinseiFileName, "DataRoot/構成情報", XMLDoc, XMLNode)
             AnsNum = basXMLAccess.XMLItemRead(CellData, "管理情報/手続番号/手続ID", XMLNode)
@@ -335,7 +334,7 @@ Partial Module basIkkatuRun
             AnsNum = basXMLAccess.XMLSave(ShinseiFileName, XMLDoc)
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
