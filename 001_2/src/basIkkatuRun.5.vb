@@ -276,6 +276,12 @@ Partial Module basIkkatuRun
                 ret = ret + tmpRet
             End If
 
+            If ret <> 0 Then
+                ErrLogMake(-90, intSinseiNum, "")
+                SetXMLKanri = -1
+                Exit Function
+            End If
+
         End If
 
         P_Name = "構成情報/添付書類属性情報"
