@@ -215,6 +215,7 @@ Module basSet2XMLCom
 			If XmlData4(intCnt).intXmlNameFlg = 99 Then Exit For
 			If XmlData4(intCnt).intXmlNameFlg > 0 Then   '開始タグ
 				strTmpHo1 = XmlData4(intCnt).strXmlValue
+				intAppFlg = XmlData4(intCnt).intXmlNameFlg
 				Name1 = XmlData4(intCnt).strXmlName1
 				Name2 = XmlData4(intCnt).strXmlName2
 				SetRetCode = basXMLAccess.XMLItemWrite2(strTmpHo1, Name1, intAppFlg, Name2, BaseNode)
