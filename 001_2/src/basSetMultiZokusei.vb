@@ -82,9 +82,9 @@ Module basSetMultiZokusei
 
         '   設定対象情報行を取得
         For shtCount = 0 To UBound(strWorkData)
-            ' If no element holds the tag, shtSetPoint stays 0 and the Replace below changes
+            ' If no element holds the empty template, shtSetPoint stays 0 and the Replace below changes
             ' nothing unless element 0 holds the template.
-            If InStr(strWorkData(shtCount), "<申請書属性情報>") <> 0 Then
+            If InStr(strWorkData(shtCount), "<申請書属性情報><申請書様式ID></申請書様式ID><申請書様式バージョン></申請書様式バージョン><申請書様式名称></申請書様式名称><申請書ファイル名称></申請書ファイル名称></申請書属性情報>") <> 0 Then
                 ' Only the exact empty template is replaced; a block that already holds values is
                 ' left as is.
                 shtSetPoint = shtCount
