@@ -381,6 +381,7 @@ Module basSetXML12373
 
             '申請年月日　年号
             errData = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(71), "申請欄/申請年月日/年号", n)
+            errItem = errItem + errData
             '申請年月日　年
             If Trim(strFileLineData.strFileCellData(72)) <> "" Then
                 errData = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(72), "申請欄/申請年月日/年", n)
