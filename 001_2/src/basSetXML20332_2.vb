@@ -73,7 +73,7 @@ Module basSetXML20332_2
                 ReDim Preserve strPayStateSet(intI).strPayStateItem(13)
 
                 For intData = 0 To 13
-                    strPayStateSet(intI).strPayStateItem(intData) = Trim(strFileLineData.strFileCellData(intI * 14 + 44 + intData))
+                    strPayStateSet(intI).strPayStateItem(intData) = EscapeXmlText(Trim(strFileLineData.strFileCellData(intI * 14 + 44 + intData)))
                 Next intData
                 intCount = intCount + 1
             Else
@@ -109,7 +109,7 @@ Module basSetXML20332_2
                 ReDim Preserve strPayStateSet(intI).strPayStateItem(13)
 
                 For intData = 0 To 13
-                    strPayStateSet(intI).strPayStateItem(intData) = Trim(strFileLineData.strFileCellData(intI * 14 + 235 + intData))
+                    strPayStateSet(intI).strPayStateItem(intData) = EscapeXmlText(Trim(strFileLineData.strFileCellData(intI * 14 + 235 + intData)))
                 Next intData
 
                 intCount = intCount + 1
@@ -713,6 +713,13 @@ GoToExit_Norm:
 GoToExit_Err:
 
 
+    End Function
+
+    ''' <summary>
+    ''' Returns the text with &amp;, &lt; and &gt; written as XML entities for element content.
+    ''' </summary>
+    Private Function EscapeXmlText(ByVal strText As String) As String
+        Return Replace(Replace(Replace(strText, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
     End Function
 
 End Module
