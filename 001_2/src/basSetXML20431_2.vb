@@ -62,7 +62,7 @@ Module basSetXML20431_2
 				ReDim Preserve arrPayState(intCnt).strPayStateItem(13)
 				'賃金支払状況を取得
 				For intCnt2 = 0 To 13 Step 1
-					arrPayState(intCnt).strPayStateItem(intCnt2) = Trim(strFileLineData.strFileCellData(intCnt * 14 + 44 + intCnt2))
+					arrPayState(intCnt).strPayStateItem(intCnt2) = EscapeXmlText(Trim(strFileLineData.strFileCellData(intCnt * 14 + 44 + intCnt2)))
 				Next intCnt2
 				intPayStateCnt = intPayStateCnt + 1
 			Else
@@ -95,7 +95,7 @@ Module basSetXML20431_2
 				ReDim Preserve arrPayState(intCnt).strPayStateItem(13)
 				'賃金支払状況を取得
 				For intCnt2 = 0 To 13 Step 1
-					arrPayState(intCnt).strPayStateItem(intCnt2) = Trim(strFileLineData.strFileCellData(intCnt * 14 + 235 + intCnt2))
+					arrPayState(intCnt).strPayStateItem(intCnt2) = EscapeXmlText(Trim(strFileLineData.strFileCellData(intCnt * 14 + 235 + intCnt2)))
 				Next intCnt2
 				intPayStateCnt = intPayStateCnt + 1
 			Else
@@ -691,5 +691,10 @@ EXIT_FUNCTION:
 		intRet = 0
 EXIT_FUNCTION: 
 		SetPayStatusInfo = intRet
+	End Function
+	
+	'XMLテキスト用に特殊文字を置換する
+	Private Function EscapeXmlText(ByVal strText As String) As String
+		EscapeXmlText = Replace(Replace(Replace(strText, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
 	End Function
 End Module
