@@ -76,8 +76,8 @@ Module basSetXML20433_2
 				
 				ReDim Preserve strBracketsSet(intCount2).strPayStateItem(13)
 				For intCount3 = 0 To 13 Step 1
-					' Values are stored trimmed and in cell order, so item k is cell start + k.
-					strBracketsSet(intCount2).strPayStateItem(intCount3) = Trim(strFileLineData.strFileCellData((intCount2 * 14) + 44 + intCount3))
+					' Values are stored trimmed, XML-escaped and in cell order, so item k is cell start + k.
+					strBracketsSet(intCount2).strPayStateItem(intCount3) = EscapeXmlText(Trim(strFileLineData.strFileCellData((intCount2 * 14) + 44 + intCount3)))
 				Next 
 				
 				intStaCount = intStaCount + 1
@@ -116,7 +116,7 @@ Module basSetXML20433_2
 				
 				ReDim Preserve strBracketsSet(intCount2).strPayStateItem(13)
 				For intCount3 = 0 To 13 Step 1
-					strBracketsSet(intCount2).strPayStateItem(intCount3) = Trim(strFileLineData.strFileCellData((intCount2 * 14) + 235 + intCount3))
+					strBracketsSet(intCount2).strPayStateItem(intCount3) = EscapeXmlText(Trim(strFileLineData.strFileCellData((intCount2 * 14) + 235 + intCount3)))
 				Next 
 				
 				intStaCount = intStaCount + 1
@@ -587,6 +587,10 @@ Module basSetXML20433_2
 		
 		SetPayStatusInfo = 0
 		
+	End Function
+	
+	Private Function EscapeXmlText(ByVal strValue As String) As String
+		Return Replace(Replace(Replace(strValue, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
 	End Function
 	
 	
