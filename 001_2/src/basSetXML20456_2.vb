@@ -66,7 +66,7 @@ Module basSetXML20456_2
                 ReDim Preserve T_PayState(i)
                 ReDim Preserve T_PayState(i).strPayStateItem(13)
 				For j = 0 To 13
-                    T_PayState(i).strPayStateItem(j) = Trim(strFileLineData.strFileCellData(i * 14 + 44 + j))
+                    T_PayState(i).strPayStateItem(j) = EscapeXmlText(Trim(strFileLineData.strFileCellData(i * 14 + 44 + j)))
                 Next 
 				
 				intSetNum = intSetNum + 1
@@ -104,7 +104,7 @@ Module basSetXML20456_2
                 ReDim Preserve T_PayState(i)
                 ReDim Preserve T_PayState(i).strPayStateItem(13)
 				For j = 0 To 13
-                    T_PayState(i).strPayStateItem(j) = Trim(strFileLineData.strFileCellData(i * 14 + 235 + j))
+                    T_PayState(i).strPayStateItem(j) = EscapeXmlText(Trim(strFileLineData.strFileCellData(i * 14 + 235 + j)))
 				Next 
 				
 				intSetNum = intSetNum + 1
@@ -539,6 +539,13 @@ Module basSetXML20456_2
 		
 		' 0 is set only here, after the file name has been stored.
 		SetXML20456_2 = 0
+	End Function
+	
+	''' <summary>
+	''' Returns the text with markup characters written as XML entities.
+	''' </summary>
+	Private Function EscapeXmlText(ByVal strText As String) As String
+		Return strText.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
 	End Function
 	
 	'========================================
