@@ -80,11 +80,13 @@ Module basSetXML20457_2
         If Trim(strFileLineData.strFileCellData(3)) <> "" Then ' 第二面　(1)　休業開始時賃金月額の算定基礎期間
             ' One input cell fills both the certificate item and its 受理 item.
             ErrCode = XMLItemWrite(strFileLineData.strFileCellData(3), strParent & "休業開始時賃金月額証明書", objNode)
+            intErrCnt = intErrCnt + ErrCode
             ErrCode = XMLItemWrite(strFileLineData.strFileCellData(3), strParent & "休業開始時賃金月額証明書受理", objNode)
             intErrCnt = intErrCnt + ErrCode
         End If
         If Trim(strFileLineData.strFileCellData(4)) <> "" Then ' 第二面　(2)　所定労働時間短縮開始時賃金の算定基礎期間
             ErrCode = XMLItemWrite(strFileLineData.strFileCellData(4), strParent & "所定労働時間短縮開始時賃金証明書", objNode)
+            intErrCnt = intErrCnt + ErrCode
             ErrCode = XMLItemWrite(strFileLineData.strFileCellData(4), strParent & "所定労働時間短縮開始時賃金証明書受理", objNode)
             intErrCnt = intErrCnt + ErrCode
         End If
