@@ -55,6 +55,7 @@ Module basSetXML20458_2
             ' content for that element. A non-blank cell is written untrimmed. Cell 3 fills both
             ' the certificate element and its 受理 element.
             intRet = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(3), strprefix & "休業開始時賃金月額証明書", objRoot)
+            temp = temp + intRet
             intRet = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(3), strprefix & "休業開始時賃金月額証明書受理", objRoot)
             temp = temp + intRet
         End If
@@ -63,6 +64,7 @@ Module basSetXML20458_2
         If Trim(strFileLineData.strFileCellData(4)) <> "" Then
             ' Cell 4 likewise fills both the certificate element and its 受理 element.
             intRet = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(4), strprefix & "所定労働時間短縮開始時賃金証明書", objRoot)
+            temp = temp + intRet
             intRet = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(4), strprefix & "所定労働時間短縮開始時賃金証明書受理", objRoot)
             temp = temp + intRet
         End If
