@@ -512,6 +512,10 @@ Module basSetXML20628_2
         ' intSetNum rows are edited, one after another from the page's first line.
         For inti = 0 To intSetNum - 1
 
+            For intj = 0 To UBound(strSetData(inti).strPayStateItem)
+                strSetData(inti).strPayStateItem(intj) = EscapeXmlText(strSetData(inti).strPayStateItem(intj))
+            Next
+
             '賃金の内容-月（被保険者期間算定対象期間_前日）を設定
             intSetTextCnt = intPageTextCnt
             '=======================================================================
@@ -598,5 +602,9 @@ Module basSetXML20628_2
         ' 賃金の内容の情報の設定情報を保存するための構造体型の配列を定義
         Dim strPayStateItem() As String           '00:賃金の内容項目
     End Structure
+
+    Private Function EscapeXmlText(ByVal strValue As String) As String
+        Return Replace(Replace(Replace(strValue, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
+    End Function
 
 End Module
