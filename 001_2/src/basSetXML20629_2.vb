@@ -522,6 +522,7 @@ Module basSetXML20629_2
         Dim intLoopCnt As Short               'ループカウンタ
 
         Dim intSerIFrow As Short      '検索用行数
+        Dim intItemIdx As Short       '項目ループカウンタ
 
 
         SetPayStatusInfo = -1
@@ -588,6 +589,11 @@ Module basSetXML20629_2
 
         ' intSetNum is at most 12, the size of the input table.
         For intLoopCnt = 0 To intSetNum - 1
+
+            For intItemIdx = 0 To 13
+                strSetData(intLoopCnt).strPayStateItem(intItemIdx) = Replace(Replace(Replace(strSetData(intLoopCnt).strPayStateItem(intItemIdx), _
+                                                                    "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
+            Next intItemIdx
 
             ' Replace puts the value just before the closing tag, so an empty element receives
             ' only the value. Every occurrence on the line is changed, so each targeted line must
