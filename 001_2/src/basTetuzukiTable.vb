@@ -1257,8 +1257,7 @@ Module basTetuzukiTable
     ''' </summary>
     Public Function GFlngGetSinFolderName(ByVal pstrFileName As String, ByRef pstrFolderName As String) As Integer
 
-        ' Any runtime error in the body goes to ErrorHand, including one thrown by Substring
-        ' below.
+        ' Any runtime error in the body goes to ErrorHand.
         On Error GoTo ErrorHand
 
         Dim i As Integer
@@ -1304,10 +1303,9 @@ Module basTetuzukiTable
                     ' characters of the stem alone, whatever follows. Only the four rows under
                     ' procedure 4950019900032000 have that prefix. The first of them is reached
                     ' first, so it is always the one that matches, and every such file goes to
-                    ' that folder. If the loop reaches these rows with a stem shorter than 10
-                    ' characters, strFileName.Substring throws. That goes to ErrorHand, shows the
-                    ' message and returns -1.
-                    If LCase(.strSinseisyoYousikiId).Substring(0, 10) = strFileName.Substring(0, 10) Then
+                    ' that folder. A stem shorter than 10 characters is compared whole, so it
+                    ' never matches these rows and the search goes on.
+                    If LCase(.strSinseisyoYousikiId).Substring(0, 10) = Left(strFileName, 10) Then
                         isFnd = i + 1
                         pstrFolderName = .strTetuzukiId
                         Exit For
