@@ -237,6 +237,7 @@ Partial Module basZipMake
         intFile = FreeFile()
         ' The link file is written before the application file is checked, so Xlink.txt stays in
         ' the work folder even when the check below fails.
+        If Len(Dir(strLinkFileName)) > 0 Then Kill(strLinkFileName)
         FileOpen(intFile, strLinkFileName, OpenMode.Binary)
         ' Record number 1 in Binary mode writes from the first byte of the file.
         FilePut(intFile, strLinkText, 1)
