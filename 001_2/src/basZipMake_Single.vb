@@ -1039,23 +1039,16 @@ MFlngIkkatu_err:
 
         'lngCount = 構成管理情報数　ここまで(必要部分だけコピー)
         For intStatus = 0 To mIntSyoumeisyoCot
-            ' Pass n puts certificate n + 1 into the first slot, because MFlngCreateLinkFile
-            ' writes only strSyoumeisyo(plngIndex) as the first link line. Pass 1 takes slot 2,
-            ' pass 2 takes slot 3, and so on. The extra certificates are therefore read by
-            ' position: they are expected to fill slots 2 upward without gaps, since
-            ' mIntSyoumeisyoCot counts how many slots are filled but not which ones.
+            ' Pass n puts the nth filled extra certificate into the first slot, because
+            ' MFlngCreateLinkFile writes only strSyoumeisyo(plngIndex) as the first link line.
+            ' Empty slots among 2 to 5 are skipped, since mIntSyoumeisyoCot counts how many
+            ' slots are filled but not which ones.
             Select Case intStatus
                 Case 0
                     '証明書情報をバックアップ
                     strWork = ptypIkkatuInfo.strSyoumeisyo(plngIndex)
-                Case 1
-                    ptypIkkatuInfo.strSyoumeisyo(plngIndex) = ptypIkkatuInfo.strSyoumeisyo_2(plngIndex)
-                Case 2
-                    ptypIkkatuInfo.strSyoumeisyo(plngIndex) = ptypIkkatuInfo.strSyoumeisyo_3(plngIndex)
-                Case 3
-                    ptypIkkatuInfo.strSyoumeisyo(plngIndex) = ptypIkkatuInfo.strSyoumeisyo_4(plngIndex)
-                Case 4
-                    ptypIkkatuInfo.strSyoumeisyo(plngIndex) = ptypIkkatuInfo.strSyoumeisyo_5(plngIndex)
+                Case Else
+                    ptypIkkatuInfo.strSyoumeisyo(plngIndex) = MFstrGetExtraSyoumeisyo(ptypIkkatuInfo, plngIndex, intStatus)
             End Select
 
             'リンケージファイル作成
@@ -2456,6 +2449,26 @@ MFlngReadStat_err:
         Call GSLogOut("×処理の成否ファイル読込み処理 エラー " & Err.Number & "：" & Err.Description)
         Resume MFlngReadStat_exit
 
+    End Function
+
+    ' Returns the pintNo-th filled certificate among slots 2 to 5, or "" if there is none.
+    Private Function MFstrGetExtraSyoumeisyo(ByRef ptypIkkatuInfo As T_IkkatuInfo, ByVal plngIndex As Integer, ByVal pintNo As Short) As String
+        Dim strList() As String
+        Dim intFound As Short
+        Dim k As Integer
+
+        MFstrGetExtraSyoumeisyo = ""
+        strList = New String() {ptypIkkatuInfo.strSyoumeisyo_2(plngIndex), ptypIkkatuInfo.strSyoumeisyo_3(plngIndex), ptypIkkatuInfo.strSyoumeisyo_4(plngIndex), ptypIkkatuInfo.strSyoumeisyo_5(plngIndex)}
+        intFound = 0
+        For k = 0 To 3
+            If Len(strList(k)) > 0 Then
+                intFound = intFound + 1
+                If intFound = pintNo Then
+                    MFstrGetExtraSyoumeisyo = strList(k)
+                    Exit Function
+                End If
+            End If
+        Next
     End Function
 
 End Module
