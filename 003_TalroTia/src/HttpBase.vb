@@ -255,9 +255,10 @@ Public Class HttpBase
             ' in WebErrMsg. Other exceptions reach the outer handler and are only logged.
             Try
                 LogOut(sendData)
-                Dim st As Stream = WebReq.GetRequestStream()
-                st.Write(SendByte, 0, SendByte.Length)
-                st.Close()
+                Using st As Stream = WebReq.GetRequestStream()
+                    st.Write(SendByte, 0, SendByte.Length)
+                    st.Close()
+                End Using
                 ' RTN_OK here means only that the body was written. The server's status is
                 ' read later by HttpRecv.
                 HttpSend = LANRAVOConst.RTN_OK
@@ -313,11 +314,12 @@ Public Class HttpBase
 
             ' A StreamReader given no encoding decodes as UTF-8 unless a byte-order mark says
             ' otherwise.
-            Dim sr As StreamReader = New StreamReader(st)
-            recvData = sr.ReadToEnd()
+            Using sr As StreamReader = New StreamReader(st)
+                recvData = sr.ReadToEnd()
 
-            sr.Close()
-            st.Close()
+                sr.Close()
+                st.Close()
+            End Using
             ':: デバッグ用：受信XMLを表示
             LogOut(recvData)
             Return LANRAVOConst.RTN_OK
