@@ -41,6 +41,7 @@ Public Class HttpOfficialDocumentCompleted
             result = xmlS.XmlCreate(sendPara)
             If result <> 0 Then
                 ret = -10001
+                Return ret
             End If
 
             'ＨＴＴＰ送信（PUTメソッド使用）
