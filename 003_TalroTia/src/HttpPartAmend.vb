@@ -43,6 +43,7 @@ Public Class HttpPartamend
             result = xmlS.XmlCreate(sendPara)
             If result <> 0 Then
                 ret = -10001
+                Return ret
             End If
 
             'ＨＴＴＰ送信
