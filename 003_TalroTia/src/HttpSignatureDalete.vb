@@ -58,10 +58,12 @@ Public Class HttpSignatureDalete
                 '削除する x509証明書情報を取得
                 sendPara.ApplData_DelX509Certificate = xKeyData.GetXml.GetElementsByTagName("X509Certificate").Item(0).FirstChild.Value
             End If
-            '送信情報をXMLに設定
-            result = xmlS.XmlCreate(sendPara)
-            If result <> 0 Then
-                ret = -10001
+            If result = 0 Then
+                '送信情報をXMLに設定
+                result = xmlS.XmlCreate(sendPara)
+                If result <> 0 Then
+                    ret = -10001
+                End If
             End If
 
             If result = 0 Then
