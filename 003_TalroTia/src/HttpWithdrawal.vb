@@ -42,6 +42,7 @@ Public Class HttpWithdrawal
             result = xmlS.XmlCreate(sendPara)
             If result <> 0 Then
                 ret = -10001
+                Return ret
             End If
 
             'ＨＴＴＰ送信
