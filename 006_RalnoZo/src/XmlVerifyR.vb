@@ -442,7 +442,7 @@ Public Class XmlBankR
 
                     '1.信託銀行　タグ情報処理
                     xElemNodeList_TrustBank = xElem.GetElementsByTagName("TrustBank")
-                    If Not (xElemNodeList_TrustBank Is Nothing) Then
+                    If Not (xElemNodeList_TrustBank Is Nothing) AndAlso (0 < xElemNodeList_TrustBank.Count) Then
                         'Initial単位のタグ情報を設定
                         xElemNodeList_Initial = TryCast(xElemNodeList_TrustBank.Item(0), XmlElement).GetElementsByTagName("Initial")
                         If Not (xElemNodeList_Initial Is Nothing) Then
@@ -476,7 +476,7 @@ Public Class XmlBankR
 
                     '2.信用金庫　タグ情報処理
                     xElemNodeList_ShinkinBank = xElem.GetElementsByTagName("ShinkinBank")
-                    If Not (xElemNodeList_ShinkinBank Is Nothing) Then
+                    If Not (xElemNodeList_ShinkinBank Is Nothing) AndAlso (0 < xElemNodeList_ShinkinBank.Count) Then
                         'Bank単位のタグ情報を設定
                         xElemNodeList_Bank = TryCast(xElemNodeList_ShinkinBank.Item(0), XmlElement).GetElementsByTagName("Bank")
 
@@ -495,7 +495,7 @@ Public Class XmlBankR
 
                     '3.信用組合　タグ情報処理
                     xElemNodeList_CreditUnion = xElem.GetElementsByTagName("CreditUnion")
-                    If Not (xElemNodeList_CreditUnion Is Nothing) Then
+                    If Not (xElemNodeList_CreditUnion Is Nothing) AndAlso (0 < xElemNodeList_CreditUnion.Count) Then
                         'Bank単位のタグ情報を設定
                         xElemNodeList_Bank = TryCast(xElemNodeList_CreditUnion.Item(0), XmlElement).GetElementsByTagName("Bank")
                         If Not (xElemNodeList_Bank Is Nothing) Then
@@ -513,7 +513,7 @@ Public Class XmlBankR
 
                     '4.農林中央金庫　タグ情報処理
                     xElemNodeList_NorinchukinBank = xElem.GetElementsByTagName("NorinchukinBank")
-                    If Not (xElemNodeList_NorinchukinBank Is Nothing) Then
+                    If Not (xElemNodeList_NorinchukinBank Is Nothing) AndAlso (0 < xElemNodeList_NorinchukinBank.Count) Then
                         'Bank単位のタグ情報を設定
                         xElemNodeList_Bank = TryCast(xElemNodeList_NorinchukinBank.Item(0), XmlElement).GetElementsByTagName("Bank")
                         If Not (xElemNodeList_Bank Is Nothing) Then
@@ -532,7 +532,7 @@ Public Class XmlBankR
 
                     '5.労働金庫　タグ情報処理
                     xElemNodeList_LabourBank = xElem.GetElementsByTagName("LabourBank")
-                    If Not (xElemNodeList_LabourBank Is Nothing) Then
+                    If Not (xElemNodeList_LabourBank Is Nothing) AndAlso (0 < xElemNodeList_LabourBank.Count) Then
                         'Bank単位のタグ情報を設定
                         xElemNodeList_Bank = TryCast(xElemNodeList_LabourBank.Item(0), XmlElement).GetElementsByTagName("Bank")
                         If Not (xElemNodeList_Bank Is Nothing) Then
