@@ -130,8 +130,10 @@ Public Class TalroTiaTests
     Public Sub StepCodes_NameTheFirstFailingStep()
         ' -10001: the request XML cannot be built.
         Assert.Equal(LANRAVOConst.RTN_XML_CREATE_ERROR, New HttpSignatureUpdate().HttpPost(EgovFixture.CertA, SigDate(), Nothing, New Result, New ApplDataSignatureAppend))
+        Assert.Equal(LANRAVOConst.RTN_XML_CREATE_ERROR, New HttpApply().HttpPost("0123456789abcdef", Nothing, New Result, New ApplDataApply))
         ' -10002: no certificate of that name to sign with.
         Assert.Equal(LANRAVOConst.RTN_SIG_CREATE_ERROR, New HttpUser().HttpPost("CN=Nobody, O=Test, C=JP", SigDate(), UserPara("nobody"), New Result, New ApplDataUser))
+        Assert.Equal(LANRAVOConst.RTN_SIG_CREATE_ERROR, New HttpSignatureDalete().HttpPost("CN=Nobody, O=Test, C=JP", EgovFixture.CertA, SigDate(), New DataRootSignatureDelete With {.ApplData_Id = "ApplData", .ApplData_UserID = "nobody"}, New Result, New ApplDataSignatureAppend))
         ' -10004: nothing listens where the INI points.
         EgovFixture.WriteIni("http://127.0.0.1:" & EgovFixture.FreePort() & "/shinsei/")
         Try
