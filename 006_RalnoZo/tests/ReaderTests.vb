@@ -135,6 +135,11 @@ Public Class ReaderTests
         Assert.Equal({"あ:あ銀行,い銀行", "か:"}, bank.TrustBankItem.Cast(Of InitialContents).Select(Function(i) i.Name & ":" & String.Join(",", i.InitialBankItem.Cast(Of BankContents).Select(Function(b) b.FinancialName))).ToArray())
         Assert.Equal({2, 1, 1, 1}, {bank.ShinkinBankItem.Count, bank.CreditUnionItem.Count, bank.NorinchukinBankItem.Count, bank.LabourBankItem.Count})
         Assert.Equal("20261201", bank.FinancialTypeListDate)
+        ' A reply that lacks some categories still reads the others and the list date.
+        Dim some As New ApplDataBank
+        Assert.Equal(0, New XmlBankR().XmlAnalyze(Reply("<ShinkinBank>" & other & "</ShinkinBank><LabourBank>" & other & "</LabourBank><FinancialTypeListDate>20261201</FinancialTypeListDate>"), result, some))
+        Assert.Equal({0, 1, 0, 0, 1}, {some.TrustBankItem.Count, some.ShinkinBankItem.Count, some.CreditUnionItem.Count, some.NorinchukinBankItem.Count, some.LabourBankItem.Count})
+        Assert.Equal("20261201", some.FinancialTypeListDate)
 
         Dim pay As New ApplDataPayment
         Assert.Equal(0, New XmlPaymentR().XmlAnalyze(Reply("<ArriveID>A1</ArriveID><ApplyPay><PayNumber>P1</PayNumber><PayStatus>0</PayStatus></ApplyPay><ApplyPay><PayNumber>P2</PayNumber><PayStatus>1</PayStatus></ApplyPay>"), result, pay))
