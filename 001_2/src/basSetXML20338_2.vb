@@ -77,7 +77,7 @@ Module basSetXML20338_2
                 ' SetPayStatusInfo.
                 ReDim Preserve strPayState2Data(cntData).strPayStateItem(13)
                 For bln2 = 0 To 13
-                    strPayState2Data(cntData).strPayStateItem(bln2) = Trim(strFileLineData.strFileCellData((cntData * 14) + 44 + bln2))
+                    strPayState2Data(cntData).strPayStateItem(bln2) = EscapeXmlText(Trim(strFileLineData.strFileCellData((cntData * 14) + 44 + bln2)))
                 Next bln2
                 cntUmu = (cntUmu + 1)
 
@@ -114,7 +114,7 @@ Module basSetXML20338_2
 
 
                 For bln2 = 0 To 13
-                    strPayState2Data(cntData).strPayStateItem(bln2) = Trim(strFileLineData.strFileCellData((cntData * 14) + 235 + bln2))
+                    strPayState2Data(cntData).strPayStateItem(bln2) = EscapeXmlText(Trim(strFileLineData.strFileCellData((cntData * 14) + 235 + bln2)))
                 Next bln2
                 cntUmu = (cntUmu + 1)
 
@@ -735,5 +735,8 @@ Module basSetXML20338_2
 
     End Function
 
+    Private Function EscapeXmlText(ByVal strText As String) As String
+        Return Replace(Replace(Replace(strText, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
+    End Function
 
 End Module
