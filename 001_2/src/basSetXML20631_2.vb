@@ -85,6 +85,7 @@ Module basSetXML20631_2
         '-------------------------------------------------------------------------------------------
         If Trim(strFileLineData.strFileCellData(3)) <> "" Then
             intSubRet = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(3), y & "休業開始時賃金月額証明書", objIXMLDOMNode)
+            intMojiRet += intSubRet
             intSubRet = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(3), y & "休業開始時賃金月額証明書受理", objIXMLDOMNode)
             ' Cell 3 goes into both the certificate item and its 受理 item, so the two items always
             ' carry the same value.
@@ -93,6 +94,7 @@ Module basSetXML20631_2
         '-------------------------------------------------------------------------------------------
         If Trim(strFileLineData.strFileCellData(4)) <> "" Then
             intSubRet = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(4), y & "所定労働時間短縮開始時賃金証明書", objIXMLDOMNode)
+            intMojiRet += intSubRet
             intSubRet = basXMLAccess.XMLItemWrite(strFileLineData.strFileCellData(4), y & "所定労働時間短縮開始時賃金証明書受理", objIXMLDOMNode)
             ' Cell 4 is handled like cell 3 and is written to both the short-hours certificate
             ' item and its 受理 item.
