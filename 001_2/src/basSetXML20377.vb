@@ -401,13 +401,11 @@ Module basSetXML20377
 		'-----申請欄/申請年月日/年号
 		'2008.09.29 change Start
 		intRtn = XMLItemWrite(strFileLineData.strFileCellData(71), "申請欄/申請年月日/年号", stXMLProc)
+		intRetCode = intRetCode + intRtn
 		'2008.09.29 change End
 
 		'-----申請欄/申請年月日/年
 		If Trim(strFileLineData.strFileCellData(72)) <> "" Then
-			' Cell 71, just above, is written even when blank, and its result is replaced here
-			' without being added to intRetCode. A failed era write therefore does not fail the
-			' row.
 			intRtn = XMLItemWrite(strFileLineData.strFileCellData(72), "申請欄/申請年月日/年", stXMLProc)
 			intRetCode = intRetCode + intRtn
 		End If
