@@ -120,10 +120,9 @@ Module basSetXML13520714
             ' Both parts pass through MyNoDec and are joined with no separator.
             RtnCode = RtnCode + SetXMLItemWrite(MyNoDec(strFileLineData.strFileCellData(46)) & MyNoDec(strFileLineData.strFileCellData(47)), strfmid & "P1_個人番号または基礎年金番号", pXMLNode)    '　　　　　　　　（注５）　　　　個人番号または基礎年金番号
         Else
-            ' These cells are joined without Trim, so any padding in cell 21 or 22 goes into the
-            ' field unchanged. For example, "1234" and "567890" give "1234567890". If all four
-            ' cells are blank, an empty string is written.
-            RtnCode = RtnCode + SetXMLItemWrite(strFileLineData.strFileCellData(21) & strFileLineData.strFileCellData(22), strfmid & "P1_個人番号または基礎年金番号", pXMLNode)    '　　　　　　　　（注５）　　　　個人番号または基礎年金番号
+            ' Cells 21 and 22 are each trimmed, so padding is dropped. For example, "1234" and
+            ' "567890" give "1234567890". If all four cells are blank, an empty string is written.
+            RtnCode = RtnCode + SetXMLItemWrite(Trim(strFileLineData.strFileCellData(21)) & Trim(strFileLineData.strFileCellData(22)), strfmid & "P1_個人番号または基礎年金番号", pXMLNode)    '　　　　　　　　（注５）　　　　個人番号または基礎年金番号
         End If
         '　「　　　　　　　　　　　　　　　　　　　　　　　　喪失年月日　元号"
         RtnCode = RtnCode + SetXMLItemWrite(Trim(strFileLineData.strFileCellData(48)), strfmid & "P1_喪失年月日/P1_元号", pXMLNode)    '　（注６）　①喪失年月日　元号
