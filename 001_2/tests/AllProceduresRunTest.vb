@@ -61,6 +61,35 @@ Public Class AllProceduresRunTest
         End Using
     End Sub
 
+    ' A wage row's remark (line C fields 57 and 248) that holds "&", "<" and ">" goes into the
+    ' forms as text: every wage-row form is built and zipped with the remark escaped.
+    <Fact>
+    Public Sub WageRowRemarksWithMarkupCharactersAreZipped()
+        Dim here As String = Path.GetDirectoryName(GetType(basXMLAccess).Assembly.Location)
+        Dim lines As String() = File.ReadAllLines(FindUp(here, Path.Combine("data", "ikkatsubase2.dat")))
+        Process.Start("bash", """" & FindUp(here, Path.Combine("tests", "make-test-cert.sh")) & """ ""Ikkatsu Sample""").WaitForExit()
+        Dim data As New List(Of String) From {lines(0)}
+        For Each c As String()() In ReadCases(lines).Where(Function(k) {"20332", "20338", "20431", "20433", "20455", "20456", "20628", "20629"}.Contains(k(0)(1).Substring(8, 5)))
+            c(2)(57) = "欠勤<1日>&遅刻"
+            c(2)(248) = "欠勤<1日>&遅刻"
+            data.AddRange(c.Select(Function(f) String.Join(",", f)))
+        Next
+        Using r As New ProgramRun()
+            r.WriteData(data.ToArray())
+            r.Run()
+            Assert.Equal({"0,全申請書のZIPファイルを作成しました。,申請書 8 件作成"}, r.ErrorLines())
+            Using zip As ZipArchive = ZipFile.OpenRead(Path.Combine(r.Dir, "ikkatsu_all.zip"))
+                Dim escaped As Integer = 0
+                For Each e As ZipArchiveEntry In zip.Entries.Where(Function(z) z.FullName.EndsWith(".xml") AndAlso Not z.Name.StartsWith("kousei"))
+                    Using s As New StreamReader(e.Open(), Encoding.UTF8)
+                        escaped += Regex.Matches(s.ReadToEnd(), "欠勤&lt;1日&gt;&amp;遅刻").Count
+                    End Using
+                Next
+                Assert.Equal(16, escaped)
+            End Using
+        End Using
+    End Sub
+
     ' The cases of a data file: line A, line B and the "3"-"6" lines that follow (the header is skipped).
     Private Shared Function ReadCases(ByVal lines As String()) As List(Of String()())
         Dim cases As New List(Of String()())
