@@ -23,6 +23,7 @@ Partial Module basIkkatuRun
         Dim SuuCo As Short
         Dim ArySeq As Short
         Dim FlngRtn As Short
+        Dim WkHoseiFlg() As Integer
         Dim WaitTimeTmp As Long
 
         ' ikkatuFileUnit and sinsei are reused for every case. Their fields are cleared or
@@ -289,6 +290,7 @@ Partial Module basIkkatuRun
         ReDim ikkatuFileSet.strUketukeNo(WkZipCo - 1)
         ReDim ikkatuFileSet.strSinseiKind(WkZipCo - 1)
         ReDim ikkatuFileSet.strFolderName(WkZipCo - 1)
+        ReDim WkHoseiFlg(WkZipCo - 1)
 
         For WkFileNo = 1 To WkZipCo
 
@@ -325,6 +327,7 @@ Partial Module basIkkatuRun
             Else
                 BubunHoseiFlg = 0
             End If
+            WkHoseiFlg(WkFileNo - 1) = BubunHoseiFlg
 
             ' This receives the case's first line, its second line, the line after that, and
             ' CnvFileData taken from SinCoNum. It fills ikkatuFileUnit and sinsei, and a nonzero
@@ -560,6 +563,7 @@ Partial Module basIkkatuRun
 
             intSinseiNum = WkFileNo
             intAddOtherFlag = 0
+            BubunHoseiFlg = WkHoseiFlg(WkFileNo - 1)
 
             ' intAddOtherFlag is reset for every case and set to 1 only for these three names. All
             ' three appear only in the ZipMake list, so the flag is set only when ZipMake runs.
