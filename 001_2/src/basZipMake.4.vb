@@ -624,10 +624,10 @@ Partial Module basZipMake
 
             strSaveSyoumeisyo = ptypIkkatuInfo.strSyoumeisyo(plngIndex)
             ' Only pass 1, the first attachment, is signed with the alternate certificate entry,
-            ' and only when mIntSyoumeisyoCot is above zero. The main form and all later
+            ' and only when certificate 2 is filled. The main form and all later
             ' attachments use the entry saved at 578, which is put back at 892 once the signature
             ' value has been made.
-            If lngLoop = 1 And mIntSyoumeisyoCot > 0 Then
+            If lngLoop = 1 And Len(ptypIkkatuInfo.strSyoumeisyo_2(plngIndex)) > 0 Then
                 ptypIkkatuInfo.strSyoumeisyo(plngIndex) = ptypIkkatuInfo.strSyoumeisyo_2(plngIndex)
             End If
 
@@ -709,10 +709,9 @@ Partial Module basZipMake
                     End If
                 Case 1
                     ' For pass 1, the attachment is copied to the case folder unless its name ends
-                    ' in ".xml" and BubunHoseiFlg is non-zero. A name shorter than four characters
-                    ' makes Substring raise an error, which ends the set through ErrProc. When the
-                    ' copy is skipped, the working file stays in place until cleanup.
-                    If ptypItem.strFileName2.Substring(ptypItem.strFileName2.Length - 4) <> ".xml" Or BubunHoseiFlg = 0 Then
+                    ' in ".xml" and BubunHoseiFlg is non-zero. When the copy is skipped, the
+                    ' working file stays in place until cleanup.
+                    If Right(ptypItem.strFileName2, 4) <> ".xml" Or BubunHoseiFlg = 0 Then
                         Rename(My.Application.Info.DirectoryPath & "\" & ptypItem.strFileName2, My.Application.Info.DirectoryPath & "\" & ptypItem.strTmpFileName1_2)
                         GSLogOut("・一括申請処理（個別） 添付１ファイル　コピー：" & My.Application.Info.DirectoryPath & "\" & ptypItem.strTmpFileName1_2 & " → " & strFolderPath & "\" & ptypItem.strTmpFileName1_2)
                         If GFlngFCopy(My.Application.Info.DirectoryPath & "\" & ptypItem.strTmpFileName1_2, strFolderPath & "\" & ptypItem.strTmpFileName1_2) <> 0 Then GoTo EndProc
@@ -1039,7 +1038,7 @@ Partial Module basZipMake
                 Case 1
                     ' This uses the same condition as 649, so a pass 1 attachment and its send
                     ' structure file are either both placed in the case folder or both left out.
-                    If ptypItem.strFileName2.Substring(ptypItem.strFileName2.Length - 4) <> ".xml" Or BubunHoseiFlg = 0 Then
+                    If Right(ptypItem.strFileName2, 4) <> ".xml" Or BubunHoseiFlg = 0 Then
                         GSLogOut("・一括申請処理（個別） 送信用構成管理ファイル　コピー：" & My.Application.Info.DirectoryPath & "\WKdata\" & mstrSendKouseiKanriFileName & " → " & strFolderPath & "\" & mstrSendKouseiKanriFileName)
                         If GFlngFCopy(My.Application.Info.DirectoryPath & "\WKdata\" & mstrSendKouseiKanriFileName, strFolderPath & "\" & mstrSendKouseiKanriFileName) <> 0 Then GoTo EndProc
                     End If
