@@ -3,6 +3,7 @@ Imports System.IO.Compression
 Imports System.Security.Cryptography
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Security.Cryptography.Xml
+Imports System.Text.RegularExpressions
 Imports System.Xml
 
 ' Runs the sample (001_2/sample: three cases, two of the single-signature layout, one of the
@@ -75,15 +76,34 @@ Public Class SampleRunTest
             Assert.Equal({"0,全申請書のZIPファイルを作成しました。,申請書 3 件作成"}, r.ErrorLines())
 
             Using zip As ZipArchive = ZipFile.OpenRead(Path.Combine(r.Dir, "ikkatsu2.zip"))
-                For Each c As String() In {New String() {"4950000020415000(1)", "部分補正", "000000000000000011", "santei.csv"},
-                                           New String() {"4950000005898000(2)", "補正", "000000000000000012", "setsumei.txt"},
-                                           New String() {"4950000020415000(3)", "部分補正", "000000000000000013", "santei.csv"}}
+                ' The last case (部分補正２) leaves its form out; the others keep theirs.
+                For Each c As String() In {New String() {"4950000020415000(1)", "部分補正", "000000000000000011", "santei.csv", "495000020415029955_01.xml"},
+                                           New String() {"4950000005898000(2)", "補正", "000000000000000012", "setsumei.txt", "495000005898005595_01.xml"},
+                                           New String() {"4950000020415000(3)", "部分補正", "000000000000000013", "santei.csv", ""}}
                     Dim kousei As String = Read(zip, c(0) & "/kousei.xml")
                     Assert.Contains("<申請種別>" & c(1) & "</申請種別>", kousei)
                     Assert.Contains("<初回受付番号>" & c(2) & "</初回受付番号>", kousei)
                     Assert.Contains("<添付書類ファイル名称>" & c(3) & "</添付書類ファイル名称>", kousei)
                     Assert.NotNull(zip.GetEntry(c(0) & "/" & c(3)))
+                    If c(4) <> "" Then Assert.NotNull(zip.GetEntry(c(0) & "/" & c(4)))
                 Next
+                Assert.Null(zip.GetEntry("4950000020415000(3)/495000020415029955_01.xml"))
+            End Using
+        End Using
+    End Sub
+
+    ' Line A's certificate 2 (field 32) empty and certificate 3 (field 33) filled: every case is
+    ' built, and a single-layout structure file is signed twice, the second time with certificate 3.
+    <Fact>
+    Public Sub ALaterCertificateAfterAnEmptyOneSignsToo()
+        Using r As ProgramRun = SampleRun()
+            Dim dat As String = Path.Combine(r.Dir, "ikkatsubase2.dat")
+            File.WriteAllText(dat, File.ReadAllText(dat).Replace("""CN=Ikkatsu Sample, O=Test, C=JP"",,,,,", """CN=Ikkatsu Sample, O=Test, C=JP"",,""CN=Ikkatsu Sample, O=Test, C=JP"",,,"), New UTF8Encoding(False))
+
+            Assert.Equal(0, r.Run())
+            Assert.Equal({"0,全申請書のZIPファイルを作成しました。,申請書 3 件作成"}, r.ErrorLines())
+            Using zip As ZipArchive = ZipFile.OpenRead(Path.Combine(r.Dir, "ikkatsu2.zip"))
+                Assert.Equal(2, Regex.Matches(Read(zip, "4950000005895000(1)/kousei.xml"), "<Signature ").Count)
             End Using
         End Using
     End Sub
