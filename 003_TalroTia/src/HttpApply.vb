@@ -29,7 +29,7 @@ Public Class HttpApply
         Dim result As Integer                                               '処理結果
         ' Return codes: 0 success, -10004 send failure, -1 receive failure after a good send, and
         ' -2 any exception, including unparsable XML. -10001 is set when XmlCreate fails.
-        ret = -1
+        ret = LANRAVOConst.RTN_NG
 
         Try
             ' SetHeader copies this field into the x-eGovAPI-AccessKey header, so it is set on
@@ -40,32 +40,32 @@ Public Class HttpApply
             '電文送信
             ' 送信情報をXMLに設定
             result = xmlS.XmlCreate(sendPara)
-            If result <> 0 Then
-                ret = -10001
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_XML_CREATE_ERROR
                 Return ret
             End If
 
             'ＨＴＴＰ送信
             result = HttpSend(xmlS.xDocument.OuterXml)
-            If result <> 0 Then
-                ret = -10004          '通信エラー
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_SEND_ERROR          '通信エラー
             End If
             '電文受信
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 result = HttpRecv(strRes)
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '受信データをXML解析
                 xml.LoadXml(strRes)
                 xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
                 ' The outputs, including the application date and time, are valid only when 0 is
                 ' returned.
-                ret = 0
+                ret = LANRAVOConst.RTN_OK
             End If
 
         Catch ex As Exception
-            ret = -2
+            ret = LANRAVOConst.RTN_ERR
 
         End Try
 

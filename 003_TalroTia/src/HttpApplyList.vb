@@ -28,7 +28,7 @@ Public Class HttpApplylist
 
         ' Return codes: 0 success, -10004 send failure, -1 receive failure after a good send, and
         ' -2 any exception, including unparsable XML.
-        ret = -1
+        ret = LANRAVOConst.RTN_NG
 
         Try
             ' SetHeader adds this field as the x-eGovAPI-AccessKey header, so it is set on each
@@ -37,24 +37,24 @@ Public Class HttpApplylist
             url = EGOVAPI_URL & "1/access/apply/" & SendNumber
             '電文送信
             result = HttpSend()
-            If result <> 0 Then
-                ret = -10004              '通信エラー
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_SEND_ERROR              '通信エラー
             End If
             '電文受信
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 result = HttpRecv(strRes)
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '受信データをXML解析
                 xml.LoadXml(strRes)
                 xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
                 ' The outputs are filled only on this path.
-                ret = 0
+                ret = LANRAVOConst.RTN_OK
             End If
 
         Catch ex As Exception
-            ret = -2
+            ret = LANRAVOConst.RTN_ERR
         End Try
 
         Return ret

@@ -28,7 +28,7 @@ Public Class HttpNotice
 
         ' -1 remains when HttpRecv fails after a good send. -10004 marks a send failure, and -2
         ' marks any exception, such as a reply LoadXml rejects.
-        ret = -1
+        ret = LANRAVOConst.RTN_NG
 
         Try
             ' SetHeader copies this field into the x-eGovAPI-AccessKey header.
@@ -37,24 +37,24 @@ Public Class HttpNotice
 
             '電文送信
             result = HttpSend()
-            If result <> 0 Then
-                ret = -10004              '通信エラー
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_SEND_ERROR              '通信エラー
             End If
             '電文受信
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 result = HttpRecv(strRes)
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '受信データをXML解析
                 xml.LoadXml(strRes)
                 xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
                 ' 0 is returned only after the reply was parsed into the outputs.
-                ret = 0
+                ret = LANRAVOConst.RTN_OK
             End If
 
         Catch ex As Exception
-            ret = -2
+            ret = LANRAVOConst.RTN_ERR
         End Try
 
         Return ret

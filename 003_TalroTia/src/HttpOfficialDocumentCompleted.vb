@@ -29,7 +29,7 @@ Public Class HttpOfficialDocumentCompleted
         Dim result As Integer                                               '処理結果
         ' 0 success, -10004 send failure, -1 receive failure after a good send, and -2 any
         ' exception. -10001 is set when XmlCreate fails.
-        ret = -1
+        ret = LANRAVOConst.RTN_NG
 
         Try
             ' SetHeader sends this field as the x-eGovAPI-AccessKey header.
@@ -39,32 +39,32 @@ Public Class HttpOfficialDocumentCompleted
             '電文送信
             ' 送信情報をXMLに設定
             result = xmlS.XmlCreate(sendPara)
-            If result <> 0 Then
-                ret = -10001
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_XML_CREATE_ERROR
                 Return ret
             End If
 
             'ＨＴＴＰ送信（PUTメソッド使用）
             result = HttpSend("PUT", xmlS.xDocument.OuterXml)
-            If result <> 0 Then
-                ret = -10004          '通信エラー
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_SEND_ERROR          '通信エラー
             End If
             '電文受信
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 result = HttpRecv(strRes)
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '受信データをXML解析
                 xml.LoadXml(strRes)
                 ' Parses into ApplDataOfficialDocumentCompleted, the same reply type
                 ' HttpCommentCompleted returns.
                 xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
-                ret = 0
+                ret = LANRAVOConst.RTN_OK
             End If
 
         Catch ex As Exception
-            ret = -2
+            ret = LANRAVOConst.RTN_ERR
 
         End Try
 

@@ -23,7 +23,7 @@ Public Class HttpPaymentWeb
     '**********************************************************************
     Public Function HttpExeIE(AccessKey As String, ArriveID As String, PayNumber As String, BankName As String, ProcID As String) As Integer
         ' Only 0 or -2 can be returned, because this value is overwritten on every path.
-        HttpExeIE = -1
+        HttpExeIE = LANRAVOConst.RTN_NG
 
         Try
             '送信メッセージ
@@ -47,10 +47,10 @@ Public Class HttpPaymentWeb
             Dim targetUrl As Object = EGOVAPI_URL & "1/access/payment"
             objIE.Navigate2(targetUrl, , , objData, sHeader)
             ' 0 means navigation was started; the page load is not awaited.
-            HttpExeIE = 0
+            HttpExeIE = LANRAVOConst.RTN_OK
 
         Catch ex As Exception
-            HttpExeIE = -2
+            HttpExeIE = LANRAVOConst.RTN_ERR
         End Try
     End Function
 End Class

@@ -27,7 +27,7 @@ Public Class HttpReference
 
         ' Stays -1 when the send succeeds but HttpRecv fails. -10004 means a send failure, and -2
         ' means any exception, including a reply that LoadXml cannot parse.
-        ret = -1
+        ret = LANRAVOConst.RTN_NG
 
         Try
             ' SetHeader builds the access-key header from this field, so it is assigned on every
@@ -36,25 +36,25 @@ Public Class HttpReference
             url = EGOVAPI_URL & "1/access/reference/" & ArriveID
             '電文送信
             result = HttpSend()
-            If result <> 0 Then
-                ret = -10004              '通信エラー
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_SEND_ERROR              '通信エラー
             End If
             '電文受信
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 result = HttpRecv(strRes)
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '受信データをXML解析
                 xml.LoadXml(strRes)
                 xmlR.XmlAnalyze(xml, recvResult, recvApplDataReference)     '電文解析
                 ' Only this path returns 0, so the ByRef outputs are meaningful only when the
                 ' result is 0.
-                ret = 0
+                ret = LANRAVOConst.RTN_OK
             End If
 
         Catch ex As Exception
-            ret = -2
+            ret = LANRAVOConst.RTN_ERR
         End Try
 
         Return ret

@@ -57,7 +57,7 @@ Public Class HttpSendList
 
         ' Stays -1 when the send works but HttpRecv fails. -10004 is a send failure, and -2 is any
         ' exception, such as unparsable XML.
-        ret = -1
+        ret = LANRAVOConst.RTN_NG
         Try
             ' SetHeader reads this field for the x-eGovAPI-AccessKey header, so it is refreshed on
             ' each call.
@@ -65,24 +65,24 @@ Public Class HttpSendList
 
             '電文送信
             result = HttpSend()
-            If result <> 0 Then
-                ret = -10004              '通信エラー
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_SEND_ERROR              '通信エラー
             End If
             '電文受信
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 result = HttpRecv(strRes)
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '受信データをXML解析
                 xml.LoadXml(strRes)
                 xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
                 ' Reached only when send, receive, load and analysis all succeed.
-                ret = 0                                                     '処理結果=OK
+                ret = LANRAVOConst.RTN_OK                                                     '処理結果=OK
             End If
 
         Catch ex As Exception
-            ret = -2
+            ret = LANRAVOConst.RTN_ERR
         End Try
 
         Return ret

@@ -35,7 +35,7 @@ Public Class HttpSignatureDalete
         ' Codes: -10001 XML build, -10002 certificate lookup or signature creation, -10003 adding
         ' the signature, -10004 sending, -1 a receive failure after a good send, and -2 any
         ' exception.
-        ret = -1
+        ret = LANRAVOConst.RTN_NG
 
         Try
             ' アクセスURL作成
@@ -45,11 +45,11 @@ Public Class HttpSignatureDalete
             Dim cert As X509Certificate2 = Nothing
             ' 署名マネージャーよりX509証明書取得
             result = xmlS.GetX509(DelSigID, cert)
-            If result <> 0 Then
-                ret = -10002
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_SIG_CREATE_ERROR
             End If
             ' X509証明書取得
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 ' KeyInfoX509Data.GetXml yields an X509Data element whose X509Certificate child
                 ' holds the certificate as base64 text. That text is stored in sendPara before
                 ' XmlCreate so it is included in the request. If the element is missing, the
@@ -58,53 +58,53 @@ Public Class HttpSignatureDalete
                 '削除する x509証明書情報を取得
                 sendPara.ApplData_DelX509Certificate = xKeyData.GetXml.GetElementsByTagName("X509Certificate").Item(0).FirstChild.Value
             End If
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '送信情報をXMLに設定
                 result = xmlS.XmlCreate(sendPara)
-                If result <> 0 Then
-                    ret = -10001
+                If result <> LANRAVOConst.RTN_OK Then
+                    ret = LANRAVOConst.RTN_XML_CREATE_ERROR
                 End If
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '署名作成
                 result = xmlS.CreateSig(SigID, SigDate)
-                If result <> 0 Then
-                    ret = -10002
+                If result <> LANRAVOConst.RTN_OK Then
+                    ret = LANRAVOConst.RTN_SIG_CREATE_ERROR
                 End If
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '署名追加
                 result = xmlS.XmlSigAdd
-                If result <> 0 Then
-                    ret = -10003
+                If result <> LANRAVOConst.RTN_OK Then
+                    ret = LANRAVOConst.RTN_SIG_ADD_ERROR
                 End If
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 'ＨＴＴＰ送信
                 result = HttpSend(xmlS.xDocument.OuterXml)
-                If result <> 0 Then
-                    ret = -10004          '通信エラー
+                If result <> LANRAVOConst.RTN_OK Then
+                    ret = LANRAVOConst.RTN_SEND_ERROR          '通信エラー
                 End If
             End If
             '電文受信
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 result = HttpRecv(strRes)
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '受信データをXML解析
                 xml.LoadXml(strRes)
                 ' recvResult and recvApplData are ByVal here. Changes to the objects reach the
                 ' caller, but reassigning the parameters would not.
                 xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
-                ret = 0
+                ret = LANRAVOConst.RTN_OK
             End If
 
         Catch ex As Exception
-            ret = -2
+            ret = LANRAVOConst.RTN_ERR
 
         End Try
 

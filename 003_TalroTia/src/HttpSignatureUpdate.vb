@@ -31,7 +31,7 @@ Public Class HttpSignatureUpdate
         ' Each step runs only while result is 0, so ret holds the code of the first failure. The
         ' codes are -10001 building the XML, -10002 creating the signature, -10003 adding it,
         ' -10004 sending, -1 a receive failure after a good send, and -2 any exception.
-        ret = -1
+        ret = LANRAVOConst.RTN_NG
 
         Try
             ' アクセスURL作成
@@ -41,48 +41,48 @@ Public Class HttpSignatureUpdate
 
             ' 送信情報をXMLに設定
             result = xmlS.XmlCreate(sendPara)
-            If result <> 0 Then
-                ret = -10001
+            If result <> LANRAVOConst.RTN_OK Then
+                ret = LANRAVOConst.RTN_XML_CREATE_ERROR
             End If
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '署名作成
                 result = xmlS.CreateSig(UpdateSigID, SigDate)
-                If result <> 0 Then
-                    ret = -10002
+                If result <> LANRAVOConst.RTN_OK Then
+                    ret = LANRAVOConst.RTN_SIG_CREATE_ERROR
                 End If
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '署名追加
                 result = xmlS.XmlSigAdd
-                If result <> 0 Then
-                    ret = -10003
+                If result <> LANRAVOConst.RTN_OK Then
+                    ret = LANRAVOConst.RTN_SIG_ADD_ERROR
                 End If
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 'ＨＴＴＰ送信
                 result = HttpSend(xmlS.xDocument.OuterXml)
-                If result <> 0 Then
-                    ret = -10004          '通信エラー
+                If result <> LANRAVOConst.RTN_OK Then
+                    ret = LANRAVOConst.RTN_SEND_ERROR          '通信エラー
                 End If
             End If
             '電文受信
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 result = HttpRecv(strRes)
             End If
 
-            If result = 0 Then
+            If result = LANRAVOConst.RTN_OK Then
                 '受信データをXML解析
                 xml.LoadXml(strRes)
                 ' recvResult and recvApplData are ByVal here. Changes to the objects reach the
                 ' caller, but reassigning the parameters would not.
                 xmlR.XmlAnalyze(xml, recvResult, recvApplData)              '電文解析
-                ret = 0
+                ret = LANRAVOConst.RTN_OK
             End If
 
         Catch ex As Exception
-            ret = -2
+            ret = LANRAVOConst.RTN_ERR
         End Try
 
         Return ret
