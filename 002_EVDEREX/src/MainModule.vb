@@ -43,7 +43,7 @@ Module MainModule
             'リターンコードファイルの初期化
             Call RtnLog()
             'リターンコード
-            RtnCode = -1
+            RtnCode = ComCnst.RTN_NG
             ' This is set before ParaCheck so that any failure without its own code is written as
             ' -1. ParaCheck overrides it with -101 when the arguments are bad.
             RtnMessge = "異常が発生しました。"
@@ -51,7 +51,7 @@ Module MainModule
             Dim ret As Integer
             'パラメータチェック
             ret = ParaCheck(args, Mode, Para)
-            If ret = 0 Then
+            If ret = ComCnst.RTN_OK Then
                 ' ParaCheck has already limited Mode to 1 through 23, so exactly one case runs.
                 Select Case Mode
                     Case N1_User
@@ -152,8 +152,8 @@ Module MainModule
 
             ' Only ret = 0 overwrites the result. Any other value writes whatever RtnCode and
             ' RtnMessge hold at this point.
-            If ret = 0 Then
-                RtnCode = 0
+            If ret = ComCnst.RTN_OK Then
+                RtnCode = ComCnst.RTN_OK
                 RtnMessge = "正常終了"
             End If
 
@@ -179,20 +179,20 @@ Module MainModule
 
         Try
 
-            ParaCheck = 0
+            ParaCheck = ComCnst.RTN_OK
 
             ' The mode plus at least two parameters are required.
             If args.Length < 3 Then
                 RtnCode = -101
                 RtnMessge = "パラメータエラー"
-                ParaCheck = -1
+                ParaCheck = ComCnst.RTN_NG
                 Exit Function
             End If
 
             If Not (IsNumeric(args(0))) Then
                 RtnCode = -101
                 RtnMessge = "起動モードは１以上２３以下です。"
-                ParaCheck = -1
+                ParaCheck = ComCnst.RTN_NG
                 Exit Function
             End If
 
@@ -201,7 +201,7 @@ Module MainModule
             If Mode < 1 Or 23 < Mode Then
                 RtnCode = -101
                 RtnMessge = "起動モードは１以上２３以下です。"
-                ParaCheck = -1
+                ParaCheck = ComCnst.RTN_NG
                 Exit Function
             End If
 
@@ -215,7 +215,7 @@ Module MainModule
 
         Catch ex As Exception
             ' RtnCode is not set here, so Main writes the -1 it set before the call.
-            ParaCheck = -2
+            ParaCheck = ComCnst.RTN_ERR
             RtnMessge = ex.Message
         End Try
 
