@@ -1,5 +1,5 @@
 ' EgovServer: stand-in for the e-Gov electronic application API server (the government's, not to be had
-' here). It answers the calls 003_TalroTia makes (shared/EGOV-API.md) on a loopback port.
+' here). It answers the calls 003_TalroTia makes on a loopback port.
 '
 ' Usage: mono EgovServer.exe <port>
 '   Listens on http://127.0.0.1:<port>/ until stopped; the part of the path before "1/" is free, so
