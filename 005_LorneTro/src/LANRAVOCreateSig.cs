@@ -76,8 +76,7 @@ namespace LorneTro
             catch (Exception ex)
             {
 
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError((Exception)ex);
-                var sw = ex;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
                 retValue = -2;
 
                 Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
@@ -189,8 +188,7 @@ namespace LorneTro
             }
             catch (Exception ex)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError((Exception)ex);
-                var sw = ex;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
                 retValue = -2;
 
                 Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
@@ -242,8 +240,7 @@ namespace LorneTro
             }
             catch (Exception ex)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError((Exception)ex);
-                var sw = ex;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
                 retValue = -2;
 
                 Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
