@@ -53,7 +53,7 @@ Public Class XmlUserS
             SetItem(xElem_ApplData, "UserID", sendPara.ApplData_UserID)
 
             ' ApplData goes under DataRoot before XmlAdd attaches DataRoot to the document.
-            xDataRoot.AppendChild(CType(xElem_ApplData, XmlNode))
+            xDataRoot.AppendChild(xElem_ApplData)
             XmlCreate = XmlAdd()
 
         Catch ex As Exception
@@ -136,9 +136,9 @@ Public Class XmlBaseS
             ' The declaration must be the first node, so it is appended before DataRoot. A
             ' second XmlAdd without cls raises because a document has only one root, and -2 is
             ' returned.
-            xDocument.AppendChild(CType(docDec, XmlNode))
+            xDocument.AppendChild(docDec)
             'ルート要素「DataRoot」の追加
-            xDocument.AppendChild(CType(xDataRoot, XmlNode))
+            xDocument.AppendChild(xDataRoot)
             XmlAdd = 0
         Catch ex As Exception
             '例外エラー
@@ -158,7 +158,7 @@ Public Class XmlBaseS
         XmlSigAdd = -1
         Try
             'PSD申請用XMLの作成
-            xDocument.DocumentElement.AppendChild(xDocument.ImportNode(CType(xSigElement, XmlNode), True))
+            xDocument.DocumentElement.AppendChild(xDocument.ImportNode(xSigElement, True))
             XmlSigAdd = 0
         Catch ex As Exception
             '例外エラー
@@ -271,9 +271,9 @@ Public Class XmlBaseS
             Dim ItemText As XmlText
             ItemText = xDocument.CreateTextNode(ItemDate)
             '値設定
-            xItem.AppendChild(CType(ItemText, XmlNode))
+            xItem.AppendChild(ItemText)
             '要素追加
-            xElem.AppendChild(CType(xItem, XmlNode))
+            xElem.AppendChild(xItem)
 
             SetItem = 0
         Catch ex As Exception
@@ -402,10 +402,10 @@ Public Class XmlApplyS
             SetItem(xElem_Upload, "FileName", sendPara.ApplData_Upload_FileName)
             SetItem(xElem_Upload, "FileData", sendPara.ApplData_Upload_FileData)
             ' Upload holds FileName and then FileData, in the order of the SetItem calls.
-            xElem_ApplData.AppendChild(CType(xElem_Upload, XmlNode))
+            xElem_ApplData.AppendChild(xElem_Upload)
 
 
-            xDataRoot.AppendChild(CType(xElem_ApplData, XmlNode))
+            xDataRoot.AppendChild(xElem_ApplData)
             XmlCreate = XmlAdd()
 
         Catch ex As Exception
@@ -465,10 +465,10 @@ Public Class XmlWithdrawalS
             ' A withdrawal Upload carries FileData only, with ArriveID placed directly under
             ' ApplData.
             SetItem(xElem_Upload, "FileData", sendPara.ApplData_Upload_FileData)
-            xElem_ApplData.AppendChild(CType(xElem_Upload, XmlNode))
+            xElem_ApplData.AppendChild(xElem_Upload)
 
 
-            xDataRoot.AppendChild(CType(xElem_ApplData, XmlNode))
+            xDataRoot.AppendChild(xElem_ApplData)
             XmlCreate = XmlAdd()
 
         Catch ex As Exception
@@ -534,12 +534,12 @@ Public Class XmlPartamendS
             SetItem(xElem_Upload, "FileData", sendPara.ApplData_Upload_FileData)
 
             'appendChild
-            xElem_ApplData.AppendChild(CType(xElem_Target, XmlNode))
+            xElem_ApplData.AppendChild(xElem_Target)
             ' AppendChild order, not creation order, sets the output order: ArriveID, Target,
             ' Upload.
-            xElem_ApplData.AppendChild(CType(xElem_Upload, XmlNode))
+            xElem_ApplData.AppendChild(xElem_Upload)
 
-            xDataRoot.AppendChild(CType(xElem_ApplData, XmlNode))
+            xDataRoot.AppendChild(xElem_ApplData)
             XmlCreate = XmlAdd()
 
         Catch ex As Exception
