@@ -131,8 +131,8 @@ Public Class XmlBaseS
         XmlAdd = -1
         Try
             'ドキュメント情報 設定
-            Dim byteSection As Encoding = Encoding.GetEncoding(65001)
-            Dim docDec As XmlDeclaration = xDocument.CreateXmlDeclaration("1.0", byteSection.BodyName, Nothing)
+            Dim utf8 As Encoding = Encoding.GetEncoding(65001)
+            Dim docDec As XmlDeclaration = xDocument.CreateXmlDeclaration("1.0", utf8.BodyName, Nothing)
             ' The declaration must be the first node, so it is appended before DataRoot. A
             ' second XmlAdd without cls raises because a document has only one root, and -2 is
             ' returned.
@@ -257,11 +257,11 @@ Public Class XmlBaseS
     ''' </summary>
     ''' <param name="xElem"></param>
     ''' <param name="ItemName"></param>
-    ''' <param name="ItemDate"></param>
+    ''' <param name="ItemData"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Protected Function SetItem(ByRef xElem As XmlElement, ByVal ItemName As String, ByVal ItemDate As String) As Integer
-        ' ItemDate is written as a text node, so characters such as < and & are escaped on
+    Protected Function SetItem(ByRef xElem As XmlElement, ByVal ItemName As String, ByVal ItemData As String) As Integer
+        ' ItemData is written as a text node, so characters such as < and & are escaped on
         ' output, not read as markup. Child order follows the order of the calls.
         SetItem = -1
         Try
@@ -269,7 +269,7 @@ Public Class XmlBaseS
 
             xItem = xDocument.CreateElement(ItemName)
             Dim ItemText As XmlText
-            ItemText = xDocument.CreateTextNode(ItemDate)
+            ItemText = xDocument.CreateTextNode(ItemData)
             '値設定
             xItem.AppendChild(ItemText)
             '要素追加
@@ -287,10 +287,10 @@ Public Class XmlBaseS
     ''' </summary>
     ''' <param name="xElem"></param>
     ''' <param name="ItemName"></param>
-    ''' <param name="ItemDate"></param>
+    ''' <param name="ItemData"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Protected Function SetAttr(ByRef xElem As XmlElement, ByVal ItemName As String, ByVal ItemDate As String) As Integer
+    Protected Function SetAttr(ByRef xElem As XmlElement, ByVal ItemName As String, ByVal ItemData As String) As Integer
         ' If the element already has an attribute with this name, appending replaces it, so
         ' the last value wins.
         SetAttr = -1
@@ -299,7 +299,7 @@ Public Class XmlBaseS
             '属性宣言とノードの生成
             xAttr = xDocument.CreateAttribute(ItemName)
             '属性の内容を設定
-            xAttr.Value = ItemDate
+            xAttr.Value = ItemData
             '生成したノードを要素に追加
             xElem.Attributes.Append(xAttr)
             SetAttr = 0
@@ -327,16 +327,16 @@ Public Class XmlBaseS
         Try
             '署名指定
             'ストアを開く
-            Dim stable As X509Store = New X509Store("My", StoreLocation.CurrentUser)
-            Dim keybox As X509Certificate2Collection
+            Dim store As X509Store = New X509Store("My", StoreLocation.CurrentUser)
+            Dim collection As X509Certificate2Collection
             Dim Item As X509Certificate2
             ' OpenExistingOnly means the store must already exist; it is not created here.
-            stable.Open(OpenFlags.OpenExistingOnly)
-            keybox = New X509Certificate2Collection()
+            store.Open(OpenFlags.OpenExistingOnly)
+            collection = New X509Certificate2Collection()
 
-            stable.AddRange(keybox)
+            store.AddRange(collection)
 
-            For Each Item In stable.Certificates
+            For Each Item In store.Certificates
                 '証明書の発行先が同じものであれば、そこから秘密鍵を取り出す。
 
                 If Item.Subject = sigkey Then
@@ -345,10 +345,10 @@ Public Class XmlBaseS
                     Exit For
                 End If
             Next
-            stable.RemoveRange(keybox)
-            stable.Close()
-            stable = Nothing
-            keybox = Nothing
+            store.RemoveRange(collection)
+            store.Close()
+            store = Nothing
+            collection = Nothing
         Catch ex As Exception
             GetX509 = -2
         End Try
