@@ -376,7 +376,7 @@ GFlngFCopy_Err:
 	'戻り値：0:プロセス完了（または対象のプロセスが見つからない）
 	'     ：-1：エラー
 	'     ：-2：処理が完了しない
-	Public Function GFlngWaitForExitProcess(ByVal plngPid As Integer, Optional ByVal plngMilliseconds As Integer = -1) As Integer
+	Public Function GFlngWaitForExitProcess(ByVal plngPid As Integer, Optional ByVal plngMilliseconds As Integer = INFINITE) As Integer
 		'プロセスの終了を待ってからの処理
 		Dim lngHwnd As Integer
 		Dim lngRet As Integer
