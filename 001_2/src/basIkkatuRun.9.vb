@@ -22,7 +22,7 @@ Partial Module basIkkatuRun
                 & "18"
             dblTottyaku = "0026"
             ' The sheet number is appended as full-width digits, e.g. 2 becomes "２".
-            strName = "第３種特別加入保険料申告内訳名簿（海外派遣者）" & StrConv(CStr(CInt(intKeyNum)), VbStrConv.Wide)
+            strName = "第３種特別加入保険料申告内訳名簿（海外派遣者）" & StrConv(CStr(intKeyNum), VbStrConv.Wide)
         ElseIf strSinFileName = "4950019900032000" And intKey = 3 Then
             '特別加入保険料特例計算対象者内訳票追加の場合
             str = "4950019032" _
@@ -31,7 +31,7 @@ Partial Module basIkkatuRun
                 & (intKeyNum - 1).ToString("D2") _
                 & "19"
             dblTottyaku = "0026"
-            strName = "特別加入保険料算定基礎額特例計算対象者内訳" & StrConv(CStr(CInt(intKeyNum)), VbStrConv.Wide)
+            strName = "特別加入保険料算定基礎額特例計算対象者内訳" & StrConv(CStr(intKeyNum), VbStrConv.Wide)
         End If
         strStyleId = str
         strStyleVersion = dblTottyaku

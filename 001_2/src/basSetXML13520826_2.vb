@@ -55,7 +55,7 @@ Module basSetXML13520826_2
         intFncRtn = XMLLoad(strPATHNew, "DataRoot/A-330448-002_1", objDom, objNode)
         '-->XMLデータが取得できない場合は、エラーとする
         If intFncRtn <> 0 Then
-            ErrLogMake(CInt(-42), intSinseiNum, "")
+            ErrLogMake(-42, intSinseiNum, "")
 
         Else
 
@@ -201,7 +201,7 @@ Module basSetXML13520826_2
             ' moved.
             If intCnt <> 0 Then
                 'XML項目設定時エラーログ出力
-                ErrLogMake(CInt(-40), intSinseiNum, "")
+                ErrLogMake(-40, intSinseiNum, "")
 
                 '処理中断
                 objNode = Nothing
@@ -213,7 +213,7 @@ Module basSetXML13520826_2
                 '-->エラーがある場合は、異常終了（ログ追加）
                 If intFncRtn <> 0 Then
                     'ファイルが開放待機によるエラー出力
-                    ErrLogMake(CInt(-46), intSinseiNum, "")
+                    ErrLogMake(-46, intSinseiNum, "")
 
                     '処理中断
                     objNode = Nothing
@@ -228,7 +228,7 @@ Module basSetXML13520826_2
                     '-->エラーがある場合は、異常終了
                     If intFncRtn <> 0 Then
                         'フォルダ出力エラー
-                        ErrLogMake(CInt(-41), intSinseiNum, "")
+                        ErrLogMake(-41, intSinseiNum, "")
 
                         '処理中断
                         objNode = Nothing

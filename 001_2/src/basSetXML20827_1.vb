@@ -390,7 +390,7 @@ Module basSetXML20827_1
             objNode = Nothing
             objDom = Nothing
 
-            SetXML20827_1 = CShort(0)
+            SetXML20827_1 = 0
 
         End If
 

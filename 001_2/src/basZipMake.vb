@@ -70,7 +70,7 @@ Module basZipMake
         Call GSLogOut("・初期処理 元データフォルダ：" & mstrDataFolderName)
         ' The folder checked is the configured name plus the folder number in parentheses; for
         ' example, D:\元データ with folder number 2 gives D:\元データ(2).
-        lngRet = GFlngCheckFolder(mstrDataFolderName & "(" & CInt(intFolderNum) & ")")
+        lngRet = GFlngCheckFolder(mstrDataFolderName & "(" & intFolderNum & ")")
         If lngRet <> 0 Then
             Call GSLogOut("×初期処理 元データフォルダの確認エラー：" & mstrDataFolderName & "、復帰値＝" & lngRet)
             ' Any nonzero check code is returned unchanged, so callers see the exact reason.

@@ -102,12 +102,12 @@ Module TagAddsDLL
         If mode <> 0 AndAlso mode <> 1 Then Return 3
         Dim text As String
         Try
-            text = File.ReadAllText(LocalPath(inFile), If(mode = 0, CType(Utf8, Encoding), Encoding.Default))
+            text = File.ReadAllText(LocalPath(inFile), If(mode = 0, Utf8, Encoding.Default))
         Catch ex As Exception
             Return 1
         End Try
         Try
-            File.WriteAllBytes(LocalPath(outFile), If(mode = 0, Encoding.Default, CType(Utf8, Encoding)).GetBytes(text))
+            File.WriteAllBytes(LocalPath(outFile), If(mode = 0, Encoding.Default, Utf8).GetBytes(text))
         Catch ex As Exception
             Return 2
         End Try
