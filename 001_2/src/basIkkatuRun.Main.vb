@@ -795,7 +795,6 @@ Partial Module basIkkatuRun
         Next
 
         'ごみフォルダデリート
-        AddCo = 0
 
         '申請書案件フォルダデータが複数存在するようになれば必要らしいが現状１件づつしか
         '無いので（2009/10/20時点)不要と思う。
@@ -805,28 +804,6 @@ Partial Module basIkkatuRun
             ' The folder name is field 1 of the case's first line, as the build loop recorded it in
             ' strProceId, plus the 1-based case number, e.g. appdir\<field 1>(3).
             ikkatuFileNameSet = My.Application.Info.DirectoryPath & "\" & ikkatuFileSet.strProceId(WkFileNo - 1) & "(" & CStr(WkFileNo) & ")"
-
-            ' The lookahead is not run on the last case, since no later case needs the offset.
-            If WkFileNo <> WkZipCo Then
-                '1つ先を見る
-                If strFileData(WkFileNo * 2 - 1 + AddCo).strFileCellData(1) = "4950019900032000" Then
-                    AddCo = AddCo + 1
-                    AddCo = AddCo + basSetXML0032_3.GetLineMax0032_3(strFileData, (WkFileNo * 2) + 2 + AddCo)
-                    AddCo = AddCo + basSetXML0032_4.GetPageMax0032_4_1(strFileData, (WkFileNo * 2) + 2 + AddCo)
-                    AddCo = AddCo + basSetXML0032_4.GetPageMax0032_4_2(strFileData, (WkFileNo * 2) + 2 + AddCo)
-                Else
-                    If strFileData(WkFileNo * 2 + AddCo + 1).strFileCellData(2) = "3" Then
-                        AddCo = AddCo + 1
-                    End If
-                    ' This test runs with AddCo already raised by a "3" match just above, so after
-                    ' such a match it reads one line further on.
-                    If strFileData(WkFileNo * 2 + AddCo + 1).strFileCellData(2) = "4" Then
-                        AddCo = AddCo + 1
-                    End If
-                End If
-            Else
-                '最後まで来た
-            End If
 
             GSLogOut("・一括申請処理  申請書案件フォルダを削除：" & ikkatuFileNameSet)
             Call GFlngDeleteFiles(ikkatuFileNameSet)
