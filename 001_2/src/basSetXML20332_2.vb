@@ -715,11 +715,4 @@ GoToExit_Err:
 
     End Function
 
-    ''' <summary>
-    ''' Returns the text with &amp;, &lt; and &gt; written as XML entities for element content.
-    ''' </summary>
-    Private Function EscapeXmlText(ByVal strText As String) As String
-        Return Replace(Replace(Replace(strText, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
-    End Function
-
 End Module

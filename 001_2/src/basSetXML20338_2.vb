@@ -735,8 +735,5 @@ Module basSetXML20338_2
 
     End Function
 
-    Private Function EscapeXmlText(ByVal strText As String) As String
-        Return Replace(Replace(Replace(strText, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
-    End Function
 
 End Module

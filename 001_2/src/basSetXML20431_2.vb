@@ -692,9 +692,4 @@ EXIT_FUNCTION:
 EXIT_FUNCTION: 
 		SetPayStatusInfo = intRet
 	End Function
-	
-	'XMLテキスト用に特殊文字を置換する
-	Private Function EscapeXmlText(ByVal strText As String) As String
-		EscapeXmlText = Replace(Replace(Replace(strText, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
-	End Function
 End Module

@@ -589,10 +589,6 @@ Module basSetXML20433_2
 		
 	End Function
 	
-	Private Function EscapeXmlText(ByVal strValue As String) As String
-		Return Replace(Replace(Replace(strValue, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
-	End Function
-	
 	
 	''' <summary>
 	''' This holds one wage payment row of 14 items, indexed by the cell offset from the row's start

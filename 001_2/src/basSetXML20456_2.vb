@@ -541,13 +541,6 @@ Module basSetXML20456_2
 		SetXML20456_2 = 0
 	End Function
 	
-	''' <summary>
-	''' Returns the text with markup characters written as XML entities.
-	''' </summary>
-	Private Function EscapeXmlText(ByVal strText As String) As String
-		Return strText.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
-	End Function
-	
 	'========================================
 	'賃金支払状況等を設定
 	'[引　数］    :intSetNum  個数

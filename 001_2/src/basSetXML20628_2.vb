@@ -603,8 +603,4 @@ Module basSetXML20628_2
         Dim strPayStateItem() As String           '00:賃金の内容項目
     End Structure
 
-    Private Function EscapeXmlText(ByVal strValue As String) As String
-        Return Replace(Replace(Replace(strValue, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
-    End Function
-
 End Module

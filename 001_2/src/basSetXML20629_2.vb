@@ -591,8 +591,7 @@ Module basSetXML20629_2
         For intLoopCnt = 0 To intSetNum - 1
 
             For intItemIdx = 0 To 13
-                strSetData(intLoopCnt).strPayStateItem(intItemIdx) = Replace(Replace(Replace(strSetData(intLoopCnt).strPayStateItem(intItemIdx), _
-                                                                    "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
+                strSetData(intLoopCnt).strPayStateItem(intItemIdx) = EscapeXmlText(strSetData(intLoopCnt).strPayStateItem(intItemIdx))
             Next intItemIdx
 
             ' Replace puts the value just before the closing tag, so an empty element receives

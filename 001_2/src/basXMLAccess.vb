@@ -166,6 +166,11 @@ ErrorHandler:
 		XMLItemRead2 = XMLItemAcc(XMLACC_READ, strItemData, strNodeName1, intNodesPoint, strNodeName2, xNode)
 	End Function
 	
+	'文字列をXMLテキストに差し込めるよう、&, <, > を実体参照にする
+	Public Function EscapeXmlText(ByVal strText As String) As String
+		Return Replace(Replace(Replace(strText, "&", "&amp;"), "<", "&lt;"), ">", "&gt;")
+	End Function
+	
 	Public Function XMLItemWrite(ByVal strItemData As String, ByVal strNodeName As String, ByRef xNode As IXMLDOMNode) As Short
 		'単一項目書込みラッパー（入力パラメータの追加無し）
 		Dim iRet As Short
