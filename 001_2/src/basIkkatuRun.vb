@@ -161,9 +161,12 @@ Partial Module basIkkatuRun
         System.Windows.Forms.Application.DoEvents()
 
 
-        ' Under On Error Resume Next, a failed Rename does not stop the function. The Err.Number
-        ' written here is the only trace of it.
-        Call basIkkatu.GSLogOut("・ファイル作成 " & Err.Number & "：" & strNewFolderPath & "\" & FileName)
+        ' Under On Error Resume Next, a failed Rename (for example onto a file already there) does
+        ' not stop at once: Err.Number is kept before GSLogOut clears it, logged, and a nonzero
+        ' one returns the preset -1.
+        intRes = Err.Number
+        Call basIkkatu.GSLogOut("・ファイル作成 " & intRes & "：" & strNewFolderPath & "\" & FileName)
+        If intRes <> 0 Then Exit Function
 
         '正常終了
         AppointSetFolder = 0
@@ -175,7 +178,7 @@ Partial Module basIkkatuRun
     '***概要
 
     '***引数		AppPathS		：工作用パスファイル
-    '***戻り値	0:正常終了
+    '***戻り値	0:正常終了   -1:異常終了
     '***備考	ローカルフォルダ（AppPathS）直下のxmlファイルを削除してから
     '			XMLフォルダのDssig.xmlをAppPathS直下にコピーする
     '***************************************************************************************
@@ -202,6 +205,7 @@ Partial Module basIkkatuRun
         strDestName = AppPathS & "\" & "Dssig.xml"
 
         If basIkkatu.GFlngFCopy(strDeleteName, strDestName) <> 0 Then
+            AllxmlCut = -1
             Exit Function
         End If
 

@@ -108,6 +108,20 @@ Public Class SampleRunTest
         End Using
     End Sub
 
+    ' The first case's form left in RootData(1) by a run that did not end: the new form can't be
+    ' moved onto it, so the run stops with -41 instead of zipping the old one.
+    <Fact>
+    Public Sub AFormLeftByAnEarlierRunIsNotZipped()
+        Using r As ProgramRun = SampleRun()
+            Directory.CreateDirectory(Path.Combine(r.Dir, "RootData(1)"))
+            File.WriteAllText(Path.Combine(r.Dir, "RootData(1)", "495000005895005592_01.xml"), "<old/>")
+
+            Assert.Equal(0, r.Run())
+            Assert.StartsWith("-41,", r.ErrorLines()(0))
+            Assert.False(File.Exists(Path.Combine(r.Dir, "ikkatsu2.zip")))
+        End Using
+    End Sub
+
     ' The structure file's signature holds: its value is the certificate's over the signed
     ' information, whose digests are those of the 構成情報 and of the files beside it in the ZIP.
     Private Shared Sub AssertSigned(ByVal zip As ZipArchive, ByVal name As String)
